@@ -12,6 +12,7 @@ Public Module Host
         Get
             If _engine Is Nothing Then
                 Dim settings As String = Path.Combine(Path.GetTempPath(), "SynTests-" & Guid.NewGuid.ToString("N"))
+                HttpStub.Start()
                 _engine = New SynEngine(settings)
                 _engine.Load()
             End If
