@@ -204,7 +204,7 @@ Public Class ChatBot
     ' Handle message events (chatting)
     Public Sub OnNoResponse(sender As Object, e As NoResponseReceivedEventArgs)
         Try
-            If SettingsFile.GetElementsByTagName("bot").Item(0).InnerText <> "none" Then
+            If SettingsFile.GetElementsByTagName("bot").Item(0).InnerText.ToLower <> "none" Then
                 ' Check for a match in the swatch
                 For Each aSwatch As Swatch In SwatchList
                     If Regex.Match(e.Message, aSwatch.Pattern.ToLower).Success Then

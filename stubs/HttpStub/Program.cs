@@ -19,6 +19,7 @@ namespace HttpStub
             new OmdbHandler(),           // www.omdbapi.com /?t=...&r=XML
             new GoogleSearchHandler(),   // ajax.googleapis.com /ajax/services/search/images|video
             new ImageHandler(),          // the image hosts the answers above point to
+            new PandorabotsHandler(),    // www.pandorabots.com /pandora/talk-xml (form POST)
         };
 
         static int Main(string[] args)
