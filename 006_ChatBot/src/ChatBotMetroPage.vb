@@ -168,7 +168,7 @@ Public Class ChatBotMetroPage
             ' The removal ends the loop straight away, so only the first matching swatch element
             ' is removed.
             For Each x As XmlNode In myOwner.SettingsFile.GetElementsByTagName("swatch")
-                If x.Attributes.Item("pattern").InnerText = swatchToRemove.Pattern Then
+                If x.Attributes.ItemOf("pattern").InnerText = swatchToRemove.Pattern Then
                     myOwner.SettingsFile.DocumentElement.RemoveChild(x)
                     Exit For
                 End If
