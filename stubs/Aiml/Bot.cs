@@ -60,7 +60,7 @@ namespace Syn.Chat.Aiml
             var answers = Regex.Split(request.RawInput ?? "", @"[.!?;]+")
                 .Select(sentence => Respond(sentence, request.User, 0))
                 .Where(answer => answer != "");
-            return new Result(request, string.Join(" ", answers));
+            return new Result(string.Join(" ", answers));
         }
 
         private string Respond(string sentence, User user, int depth)
@@ -147,11 +147,9 @@ namespace Syn.Chat.Aiml
     {
         public User(string id, Bot bot)
         {
-            UserID = id;
             bot.LoadDefaultPredicates(this);
         }
 
-        public string UserID { get; }
         public SettingsDictionary Predicates { get; } = new SettingsDictionary();
     }
 
@@ -162,24 +160,20 @@ namespace Syn.Chat.Aiml
         {
             RawInput = rawInput;
             User = user;
-            Bot = bot;
         }
 
         public string RawInput { get; }
         public User User { get; }
-        public Bot Bot { get; }
     }
 
     /// <summary>The bot's answer to a request ("" when no category matched).</summary>
     public class Result
     {
-        public Result(Request request, string output)
+        public Result(string output)
         {
-            Request = request;
             Output = output;
         }
 
-        public Request Request { get; }
         public string Output { get; }
     }
 }

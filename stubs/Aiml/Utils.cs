@@ -1,4 +1,4 @@
-// Stand-in for the maker's AIML library (Syn.Chat.Aiml): the name/value dictionaries of the bot's settings and a user's predicates.
+// Stand-in for the maker's AIML library (Syn.Chat.Aiml): the name/value dictionaries of the bot's settings and a user's predicates, and the loader of .aiml files.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -31,8 +31,6 @@ namespace Syn.Chat.Aiml.Utils
 
         /// <summary>The value of a name, or "" when it has none.</summary>
         public string grabSetting(string name) => name != null && values.TryGetValue(name, out var value) ? value : "";
-
-        public bool containsSettingCalled(string name) => name != null && values.ContainsKey(name);
 
         /// <summary>The items as a settings document, in the order they were first set.</summary>
         public XmlDocument DictionaryAsXML
