@@ -19,7 +19,7 @@ namespace SynPluginsCs.Tests
             listener.Start();
             int port = ((IPEndPoint)listener.LocalEndpoint).Port;
             listener.Stop();
-            var info = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HttpStub.exe") + "\" " + port)
+            var info = new ProcessStartInfo("mono", "\"" + Path.Combine(Path.GetDirectoryName(typeof(HttpStub).Assembly.Location), "HttpStub.exe") + "\" " + port)
             { UseShellExecute = false, RedirectStandardOutput = true };
             server = Process.Start(info);
             server.StandardOutput.ReadLine();
