@@ -641,9 +641,9 @@ Public Class Media
         Private Function SendShortcutKey(window As String, key As String) As Boolean
             Dim b As Boolean = False
             Try
-                ' Keys are sent only when the integrate setting is exactly "1". Otherwise this
-                ' returns False and callers use the built-in player.
-                If GetPlugin("Media").SettingsFile.GetElementsByTagName("integrate").Item(0).InnerText = "1" Then
+                ' Keys are sent only when the integrate setting is on ("True", as the settings page
+                ' writes it). Otherwise this returns False and callers use the built-in player.
+                If CBool(GetPlugin("Media").SettingsFile.GetElementsByTagName("integrate").Item(0).InnerText) Then
                     Dim myProcesses As New List(Of Process)(Process.GetProcesses())
                     For Each proc As Process In myProcesses
                         ' Every process whose name contains the text receives the key, not just
@@ -1062,6 +1062,7 @@ Public Class Media
                     MyPlayList.appendItem(Media.MediaPlayer.currentMedia)
                     Media.MediaPlayer.currentPlaylist = MyPlayList
                     Media.MediaPlayer.settings.setMode("shuffle", True)
+                    Media.MediaPlayer.settings.setMode("loop", False)
                     cmd.Data.Caller.Respond("Media", "normal_mode")
                 Else
                     cmd.Data.Caller.Respond("Media", "no_player")
@@ -1138,7 +1139,7 @@ Public Class Media
                 ' The span becomes an absolute moment, which StartAlarmService compares with Now.
                 tempTime = SynText.GetTimeAfterTimeSpan(tem.Value)
                 theTime = tempTime
-                cmd.Data.Caller.Respond("Media", "SetAlarm", SynText.TimeSpanSentence(CInt(Now.TimeOfDay.TotalSeconds - tempTime.TimeOfDay.TotalSeconds)))
+                cmd.Data.Caller.Respond("Media", "SetAlarm", SynText.TimeSpanSentence(CInt((tempTime - Now).TotalSeconds)))
                 mainAlarmService.Enabled = True
             Catch ex As Exception
                 SynLogger.Log(Me, "SetAlarm", ex)
