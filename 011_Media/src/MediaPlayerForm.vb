@@ -10,9 +10,13 @@ Public Class MediaPlayerForm
 
     Public Sub New(ByVal theOwner As Media)
         InitializeComponent()
-        myOwner = theOwner
-        ' Added before Media adds its Closure handler, so this runs first when the engine stops.
-        AddHandler myOwner.Engine.Stopping, AddressOf Engine_Stopping
+        Try
+            myOwner = theOwner
+            ' Added before Media adds its Closure handler, so this runs first when the engine stops.
+            AddHandler myOwner.Engine.Stopping, AddressOf Engine_Stopping
+        Catch ex As Exception
+            SynLogger.Log(Me, "Constructor", ex)
+        End Try
     End Sub
 
     Private Sub Engine_Stopping(sender As Object, e As EventArgs)
