@@ -13,6 +13,9 @@ Public Module Host
             If _engine Is Nothing Then
                 Dim settings As String = Path.Combine(Path.GetTempPath(), "SynTests-" & Guid.NewGuid.ToString("N"))
                 HttpStub.Start()
+                ' The desktop-opener stand-in records into the settings folder what a Process.Start opens.
+                Environment.SetEnvironmentVariable("SYN_SETTINGS", settings)
+                Environment.SetEnvironmentVariable("PATH", Path.Combine(Path.GetDirectoryName(GetType(SynEngine).Assembly.Location), "opener") & ":" & Environment.GetEnvironmentVariable("PATH"))
                 _engine = New SynEngine(settings)
                 _engine.Load()
             End If

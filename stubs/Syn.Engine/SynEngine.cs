@@ -25,6 +25,7 @@ namespace Syn.Engine
         public SynEngine(string settingsDirectory = null)
         {
             Current = this;
+            ShellOpener.Install();
             BaseDirectory = Path.GetDirectoryName(typeof(SynEngine).Assembly.Location);
             SettingsDirectory = settingsDirectory ?? Environment.GetEnvironmentVariable("SYN_SETTINGS");
             if (string.IsNullOrEmpty(SettingsDirectory))

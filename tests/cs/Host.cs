@@ -19,7 +19,11 @@ namespace SynPluginsCs.Tests
                 if (engine == null)
                 {
                     HttpStub.Start();
-                    engine = new SynEngine(Path.Combine(Path.GetTempPath(), "SynTestsCs-" + Guid.NewGuid().ToString("N")));
+                    var settings = Path.Combine(Path.GetTempPath(), "SynTestsCs-" + Guid.NewGuid().ToString("N"));
+                    // The desktop-opener stand-in records into the settings folder what a Process.Start opens.
+                    Environment.SetEnvironmentVariable("SYN_SETTINGS", settings);
+                    Environment.SetEnvironmentVariable("PATH", Path.Combine(Path.GetDirectoryName(typeof(SynEngine).Assembly.Location), "opener") + ":" + Environment.GetEnvironmentVariable("PATH"));
+                    engine = new SynEngine(settings);
                     engine.Load();
                 }
                 return engine;
