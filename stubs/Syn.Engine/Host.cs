@@ -85,8 +85,10 @@ namespace Syn.Engine
 
         private void Build()
         {
-            window = new Form { Text = "Settings", ClientSize = new Size(900, 560), StartPosition = FormStartPosition.CenterScreen };
-            list = new ListView { Dock = DockStyle.Left, Width = 260, View = View.Tile, TileSize = new Size(240, 56), LargeImageList = new ImageList { ImageSize = new Size(48, 48), ColorDepth = ColorDepth.Depth24Bit }, MultiSelect = false };
+            window = new Form { Text = "Settings", ClientSize = new Size(1180, 640), StartPosition = FormStartPosition.CenterScreen };
+            list = new ListView { Dock = DockStyle.Left, Width = 320, View = View.Details, FullRowSelect = true, SmallImageList = new ImageList { ImageSize = new Size(32, 32), ColorDepth = ColorDepth.Depth24Bit }, MultiSelect = false };
+            list.Columns.Add("Title", 100);
+            list.Columns.Add("Description", 400);
             pageHost = new Panel { Dock = DockStyle.Fill, AutoScroll = true };
             information = new Label { Dock = DockStyle.Bottom, Height = 48, Text = Information };
             window.Controls.Add(pageHost);
@@ -100,7 +102,7 @@ namespace Syn.Engine
         private void AddToList(SynIcon icon)
         {
             var key = icon.GetHashCode().ToString();
-            if (icon.DisplayImage != null) list.LargeImageList.Images.Add(key, icon.DisplayImage);
+            if (icon.DisplayImage != null) list.SmallImageList.Images.Add(key, icon.DisplayImage);
             var item = new ListViewItem(new[] { icon.Title, icon.Description }) { ImageKey = key, Tag = icon };
             list.Items.Add(item);
         }
