@@ -145,9 +145,9 @@ namespace MediaAction
             {
                 try
                 {
-                    // Stays non-null after the window has been closed once, so a second stop still
-                    // takes this branch.
-                    if (webForm != null)
+                    // Stays non-null after the window has been closed, so a closed (disposed) window
+                    // counts as none open.
+                    if (webForm != null && !webForm.IsDisposed)
                     {
                         webForm.Close();
                         cmd.Data.Caller.Respond("MediaAction", "StopCamera:done");

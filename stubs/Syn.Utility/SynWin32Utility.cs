@@ -29,7 +29,7 @@ namespace Syn.Utility.Animation
     /// <summary>The host's window animation; here the window simply shows.</summary>
     public class FormAnimation
     {
-        public FormAnimation(Form form) { Form = form; }
+        public FormAnimation(ref Form form) { Form = form; }
         public Form Form { get; }
     }
 }
