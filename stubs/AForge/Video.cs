@@ -44,11 +44,11 @@ namespace AForge.Video.DirectShow
     /// </summary>
     public class FilterInfoCollection : ReadOnlyCollection<FilterInfo>
     {
-        public const string DefaultCamera = "Stand-in Camera";
+        private const string DefaultCamera = "Stand-in Camera";
 
         public FilterInfoCollection(Guid category) : base(Devices()) { }
 
-        public static string ListFile => Path.Combine(SynEngine.Current?.SettingsDirectory ?? Path.GetTempPath(), "Cameras.txt");
+        private static string ListFile => Path.Combine(SynEngine.Current?.SettingsDirectory ?? Path.GetTempPath(), "Cameras.txt");
 
         private static IList<FilterInfo> Devices()
         {
@@ -73,9 +73,9 @@ namespace AForge.Video.DirectShow
         private static readonly int[] places = { 160, 96, 224, 128, 200 };
         private int frames;
 
-        public VideoCaptureDevice(string deviceMoniker) { Source = deviceMoniker; }
+        /// <summary>Opens the camera of that moniker; every stand-in camera shows the same scene.</summary>
+        public VideoCaptureDevice(string deviceMoniker) { }
 
-        public string Source { get; }
         public VideoCapabilities[] VideoCapabilities { get; } = { new VideoCapabilities(new Size(640, 480)), new VideoCapabilities(new Size(320, 240)) };
         public VideoCapabilities VideoResolution { get; set; }
         public bool IsRunning { get; private set; }

@@ -61,7 +61,7 @@ namespace AForge.Vision.Motion
     {
         private int[] background;
 
-        public int DifferenceThreshold { get; set; } = 15;
+        private const int DifferenceThreshold = 15;
         public float MotionLevel { get; private set; }
 
         public bool[] ProcessFrame(UnmanagedImage frame)
@@ -86,10 +86,9 @@ namespace AForge.Vision.Motion
     /// <summary>Splits the frame into a grid and marks (every other pixel in red) the cells where enough pixels changed.</summary>
     public class GridMotionAreaProcessing : IMotionProcessing
     {
-        public int GridWidth { get; set; } = 16;
-        public int GridHeight { get; set; } = 16;
-        public float MotionAmountToHighlight { get; set; } = 0.15f;
-        public Color HighlightColor { get; set; } = Color.Red;
+        private const int GridWidth = 16, GridHeight = 16;
+        private const float MotionAmountToHighlight = 0.15f;
+        private static readonly Color HighlightColor = Color.Red;
 
         public void ProcessFrame(UnmanagedImage frame, bool[] motion)
         {
@@ -127,7 +126,7 @@ namespace Accord.Vision.Detection
     public enum ObjectDetectorScalingMode { GreaterToSmaller, SmallerToGreater }
 
     /// <summary>A rectangle of a Haar-like feature, in the cascade's window units, with its weight.</summary>
-    public class HaarRectangle
+    internal class HaarRectangle
     {
         public HaarRectangle(int x, int y, int width, int height, double weight) { X = x; Y = y; Width = width; Height = height; Weight = weight; }
         public int X { get; }
@@ -141,7 +140,7 @@ namespace Accord.Vision.Detection
     /// A stage of a cascade: one Haar-like feature (the weighted mean brightness of its rectangles, divided by the window's
     /// standard deviation) that must exceed the threshold.
     /// </summary>
-    public class HaarStage
+    internal class HaarStage
     {
         public HaarStage(double threshold, params HaarRectangle[] rectangles) { Threshold = threshold; Rectangles = rectangles; }
         public double Threshold { get; }
@@ -151,10 +150,10 @@ namespace Accord.Vision.Detection
     /// <summary>An object's cascade: its window size and the stages a window must pass.</summary>
     public class HaarCascade
     {
-        public HaarCascade(int width, int height) { Width = width; Height = height; }
-        public int Width { get; }
-        public int Height { get; }
-        public List<HaarStage> Stages { get; } = new List<HaarStage>();
+        protected HaarCascade(int width, int height) { Width = width; Height = height; }
+        internal int Width { get; }
+        internal int Height { get; }
+        internal List<HaarStage> Stages { get; } = new List<HaarStage>();
 
         /// <summary>True when the window at (x, y) with that width passes every stage. Flat windows (deviation under 10) never pass.</summary>
         internal bool Classify(IntegralImage2 image, int x, int y, int width)
@@ -254,7 +253,7 @@ namespace Accord.Vision.Tracking
     {
         public Rectangle Rectangle { get; internal set; }
         public AForge.IntPoint Center { get; internal set; }
-        public float Angle { get; internal set; }
+        internal float Angle { get; set; }
 
         /// <summary>The object's major axis: through its centre at its angle, as long as its window's longer side.</summary>
         public LineSegment GetAxis()
