@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -42,6 +43,7 @@ namespace SynPluginsCs.Tests
         public void CallsAContact()
         {
             Assert.Contains("Calling Lena Ross on Skype.", Type("call lena ross"));
+            Assert.Contains("(opens) skype:lena.ross?call", File.ReadAllLines(Path.Combine(Engine.SettingsDirectory, "opened.log")));
         }
 
         [Fact]
