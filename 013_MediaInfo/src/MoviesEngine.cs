@@ -59,10 +59,9 @@ namespace MediaInfo
 					} catch { }
 					try
 					{
-                        // The rating is rounded to a whole number before scaling, so "7.8" becomes
-                        // 8 and then 80, not 78. Convert.ToInt32 rounds halves to even, so "6.5"
-                        // gives 60. A missing or unparsable value leaves the default 0.
-                        result.ImdbRating = Convert.ToInt32(Convert.ToDouble(root.GetAttribute("imdbRating"))) * 10;
+                        // The rating is scaled by ten before it is made whole, so "7.8" gives 78.
+                        // A missing or unparsable value leaves the default 0.
+                        result.ImdbRating = Convert.ToInt32(Convert.ToDouble(root.GetAttribute("imdbRating")) * 10);
 					} catch { }
 					try
 					{
