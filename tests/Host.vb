@@ -13,6 +13,7 @@ Public Module Host
             If _engine Is Nothing Then
                 Dim settings As String = Path.Combine(Path.GetTempPath(), "SynTests-" & Guid.NewGuid.ToString("N"))
                 HttpStub.Start()
+                MsnChat.ChoosePort()
                 _engine = New SynEngine(settings)
                 _engine.Load()
             End If

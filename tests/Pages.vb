@@ -40,7 +40,7 @@ Public Module Pages
     ''' <summary>The plug-in's settings file as saved on disk.</summary>
     Public Function Saved(ByVal pluginName As String) As XmlDocument
         Dim document As New XmlDocument
-        document.Load(SynPlugin.GetPlugin(pluginName).SettingsFilePath)
+        document.Load(Engine.Plugins(pluginName).SettingsFilePath)
         Return document
     End Function
 

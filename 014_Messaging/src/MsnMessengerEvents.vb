@@ -2,6 +2,11 @@ Imports MSNPSharp
 
 Partial Public Class MsnMessenger
 
+    Private Sub SignedIn(ByVal sender As Object, ByVal e As EventArgs)
+        ' Login only starts the connection; the sign-in is complete here, and LogOut depends on it.
+        LoggedIn = True
+    End Sub
+
     Private Sub MessageReceived(ByVal sender As Object, ByVal e As TextMessageArrivedEventArgs)
         Try
             Dim ud As New Syn.Engine.Data.UserData
