@@ -30,6 +30,9 @@ namespace Syn.Engine
             return true;
         }
 
+        /// <summary>True each time the seconds have passed for the key; the first call starts the interval.</summary>
+        public static bool Delay(Guid key, int seconds) => Delay(key, seconds, seconds);
+
         /// <summary>True once the seconds have passed since the first call with the key.</summary>
         public static bool After(Guid key, int seconds)
         {

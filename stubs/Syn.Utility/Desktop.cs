@@ -3,6 +3,9 @@ using System;
 using System.IO;
 using Syn.Engine;
 
+// The stand-ins of other desktop libraries (stubs/Shell) record through Desktop too.
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Shell")]
+
 namespace Syn.Utility
 {
     internal static class Desktop
