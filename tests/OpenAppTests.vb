@@ -1,0 +1,295 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports System.Xml
+
+Public Class OpenAppTests
+
+    Private ReadOnly Property OpenApp As Object
+        Get
+            Return SynPlugin.GetPlugin("OpenApp")
+        End Get
+    End Property
+
+    ''' <summary>A program of a unique name: a script that runs until it is ended, added as an "app" entry.</summary>
+    Private Function AddProgram() As String
+        Dim name As String = "synprobe" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim script As String = Path.Combine(Engine.SettingsDirectory, name)
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "while :; do sleep 1; done" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
+        Dim settings As XmlDocument = OpenApp.SettingsFile
+        Dim app As XmlElement = settings.CreateElement("app")
+        app.SetAttribute("name", name)
+        app.SetAttribute("link", script)
+        app.SetAttribute("pattern", "\b(" & name & ")\b")
+        settings.DocumentElement.AppendChild(app)
+        Return name
+    End Function
+
+    ''' <summary>The settings page, as the settings panel shows it, and its control of that name.</summary>
+    Private Function Page() As Control
+        Return Engine.SettingsPanel.Icons.Single(Function(i) i.Plugin Is OpenApp).Page
+    End Function
+
+    Private Function PageControl(ByVal name As String) As Object
+        Return Page().Controls.Find(name, True).Single()
+    End Function
+
+    Private Sub Click(ByVal handler As String)
+        Page().GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Page(), {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Calls a Browse handler; its dialog, once open, is answered as a user would, by the given action.</summary>
+    Private Sub Browse(ByVal handler As String, ByVal answer As Action(Of Form))
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                                   If dialog IsNot Nothing Then
+                                       timer.Stop()
+                                       answer(dialog)
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            Click(handler)
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
+
+    Private Function SavedNames(ByVal tag As String) As List(Of String)
+        Dim saved As New XmlDocument
+        saved.Load(OpenApp.SettingsFilePath)
+        Return saved.GetElementsByTagName(tag).Cast(Of XmlElement).Select(Function(e) e.GetAttribute("name")).ToList()
+    End Function
+
+    Private Function ListTexts(ByVal listBox As String) As List(Of String)
+        Return CType(PageControl(listBox), ListBox).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToList()
+    End Function
+
+    Private Function DesktopLog() As String
+        Dim log As String = Path.Combine(Engine.SettingsDirectory, "desktop.log")
+        Return If(File.Exists(log), File.ReadAllText(log), "")
+    End Function
+
+    <Fact>
+    Public Sub SendsItsReadyMessage()
+        Assert.Contains(Engine.Responses, Function(r) r.Message = "Open App is ready")
+    End Sub
+
+    <Fact>
+    Public Sub OpensAProgramFromItsSettings()
+        Dim name As String = AddProgram()
+        Try
+            Assert.Equal({"Opening " & name}, Type("open " & name))
+            Assert.Equal({"Yes, " & name & " is running"}, Type("is " & name & " running"))
+        Finally
+            Type("close " & name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClosesARunningProgram()
+        Dim name As String = AddProgram()
+        Type("open " & name)
+        Assert.Equal({"Closed " & name}, Type("close " & name))
+        Assert.Equal({"No, " & name & " is not running"}, Type("is " & name & " running"))
+        Assert.Equal({"I could not close " & name & ", it is not running"}, Type("close " & name))
+    End Sub
+
+    <Fact>
+    Public Sub OpensAProgramClassifierOffers()
+        ' A Start-menu program as Classifier lists it; this one, run without arguments, prints its usage and ends.
+        Dim program As New FileInfo(Path.Combine(Engine.BaseDirectory, "HttpStub.exe"))
+        Dim offered As List(Of FileInfo) = SynPlugin.GetPlugin("Classifier").Evaluate("GetFiles")
+        offered.Add(program)
+        Try
+            Assert.Equal({"Opening HttpStub"}, Type("please open HTTPSTUB"))
+        Finally
+            offered.Remove(program)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AProgramThatCannotStartIsNotOpened()
+        Dim name As String = AddProgram()
+        File.Delete(Path.Combine(Engine.SettingsDirectory, name))
+        Assert.Equal({"I could not open " & name}, Type("open " & name))
+    End Sub
+
+    <Fact>
+    Public Sub SearchesTheComputer()
+        Assert.Equal({"holiday photos"}, Type("search the computer for holiday photos"))
+        Assert.Contains("open the Find Files window", DesktopLog())
+    End Sub
+
+    <Fact>
+    Public Sub ListsThePrograms()
+        Dim reply As String = Type("list the programs").Single()
+        Assert.StartsWith("Here are your programs:", reply)
+        Assert.Contains("xclock" & vbNewLine & "xcalc" & vbNewLine, reply)
+    End Sub
+
+    <Fact>
+    Public Sub ListsTheWebsites()
+        Assert.Equal({"Debian" & vbNewLine & "Example" & vbNewLine}, Type("show me my websites"))
+        Assert.Equal("Here are your websites", Engine.Responses.Last().ToSpeak)
+    End Sub
+
+    <Fact>
+    Public Sub ListsTheFolders()
+        Assert.Equal({"temp" & vbNewLine & "shared files" & vbNewLine}, Type("list the folders"))
+    End Sub
+
+    <Fact>
+    Public Sub ReportsAProgramThatHasStoppedResponding()
+        Dim hung As Process = Process.Start("sleep", "300")
+        Try
+            Process.Start("kill", "-STOP " & hung.Id).WaitForExit()
+            Dim before As Integer = Engine.Responses.Count
+            Engine.RunServices()
+            Assert.Contains(Engine.Responses.Skip(before), Function(r) r.Message = "sir, sleep has stopped responding" AndAlso r.Speak)
+        Finally
+            hung.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoadsItsSpeechChoices()
+        Dim choices = Engine.SpeechRecognizer.Choices
+        Assert.Contains("list the programs", choices)
+        Assert.Contains("open Debian", choices)
+        Assert.Contains("close xclock", choices)
+        Assert.Contains("open shared files", choices)
+    End Sub
+
+    <Fact>
+    Public Sub PageAddsAndRemovesAProgram()
+        Dim name As String = "Page Program " & Guid.NewGuid.ToString("N").Substring(0, 6)
+        CType(PageControl("AppNameTextBox"), Control).Text = name
+        CType(PageControl("AppLinkTextBox"), Control).Text = "/usr/bin/xclock"
+        Click("addProgramButton_Click")
+        Assert.Contains(name, SavedNames("app"))
+        Assert.Contains(name, ListTexts("AppListBox"))
+        Assert.Contains("open " & name, Engine.SpeechRecognizer.Choices)
+        Assert.Equal("", CType(PageControl("AppNameTextBox"), Control).Text)
+
+        Dim list As ListBox = PageControl("AppListBox")
+        list.SelectedIndex = ListTexts("AppListBox").IndexOf(name)
+        Click("removeProgramButton_Click")
+        Assert.DoesNotContain(name, SavedNames("app"))
+        Assert.DoesNotContain(name, ListTexts("AppListBox"))
+    End Sub
+
+    <Fact>
+    Public Sub PageAddsAndRemovesAWebsite()
+        Dim name As String = "Page Site " & Guid.NewGuid.ToString("N").Substring(0, 6)
+        CType(PageControl("SiteNameTextBox"), Control).Text = name
+        CType(PageControl("SiteLinkTextBox"), Control).Text = "http://example.org/"
+        Click("addSiteButton_Click")
+        Assert.Contains(name, SavedNames("site"))
+        Assert.Contains("open " & name, Engine.SpeechRecognizer.Choices)
+
+        Dim list As ListBox = PageControl("SiteContainer")
+        list.SelectedIndex = ListTexts("SiteContainer").IndexOf(name)
+        Click("removeWebsiteButton_Click")
+        Assert.DoesNotContain(name, SavedNames("site"))
+        Assert.DoesNotContain(name, ListTexts("SiteContainer"))
+    End Sub
+
+    <Fact>
+    Public Sub PageAddsAndRemovesAFolder()
+        Dim name As String = "Page Folder " & Guid.NewGuid.ToString("N").Substring(0, 6)
+        CType(PageControl("FolderNameTextBox"), Control).Text = name
+        CType(PageControl("FolderPathTextBox"), Control).Text = "/usr"
+        Click("addFolderButton_Click")
+        Assert.Contains(name, SavedNames("folder"))
+        Assert.Contains(name, ListTexts("FolderContainer"))
+
+        Dim list As ListBox = PageControl("FolderContainer")
+        list.SelectedIndex = ListTexts("FolderContainer").IndexOf(name)
+        Click("removeFolderButton_Click")
+        Assert.DoesNotContain(name, SavedNames("folder"))
+    End Sub
+
+    <Fact>
+    Public Sub PageAddsASearchEngineThatSearches()
+        Dim name As String = "Engine" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        CType(PageControl("SearchNameBox"), Control).Text = name
+        CType(PageControl("SearchLinkBox"), Control).Text = "http://example.org/?q="
+        Click("addSearchEngineButton_Click")
+        Assert.Contains(name, SavedNames("search"))
+        Assert.Contains(name, ListTexts("SearchListContainer"))
+        Assert.DoesNotContain("open " & name, Engine.SpeechRecognizer.Choices)
+
+        Dim list As ListBox = PageControl("SearchListContainer")
+        list.SelectedIndex = ListTexts("SearchListContainer").IndexOf(name)
+        Click("removeSearchEngineButton_Click")
+        Assert.DoesNotContain(name, SavedNames("search"))
+    End Sub
+
+    <Fact>
+    Public Sub PageBrowsesForAProgram()
+        Dim program As String = OpenApp.SettingsFilePath
+        Browse("programBrowseButton_Click", Sub(dialog)
+                                                 dialog.Controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = program
+                                                 dialog.Controls.OfType(Of Button).Single(Function(b) b.Text = "Open").PerformClick()
+                                             End Sub)
+        Assert.Equal(program, CType(PageControl("AppLinkTextBox"), Control).Text)
+        CType(PageControl("AppLinkTextBox"), Control).Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub PageBrowsesForAFolder()
+        Browse("browseFolderButton_Click", Sub(dialog)
+                                                ' The first place under Desktop is the user's own folder.
+                                                Dim tree As TreeView = dialog.Controls.OfType(Of TreeView).Single()
+                                                tree.SelectedNode = tree.Nodes(0).Nodes(0)
+                                                dialog.Controls.OfType(Of Button).Single(Function(b) b.Text = "OK").PerformClick()
+                                            End Sub)
+        Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.Personal), CType(PageControl("FolderPathTextBox"), Control).Text)
+        CType(PageControl("FolderPathTextBox"), Control).Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub CancellingBrowseKeepsTheLocation()
+        CType(PageControl("AppLinkTextBox"), Control).Text = "/usr/bin/xcalc"
+        Browse("programBrowseButton_Click", Sub(dialog) dialog.Close())
+        Assert.Equal("/usr/bin/xcalc", CType(PageControl("AppLinkTextBox"), Control).Text)
+        CType(PageControl("AppLinkTextBox"), Control).Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub PageIgnoresAnEntryWithoutItsLink()
+        Dim name As String = "Half Entry " & Guid.NewGuid.ToString("N").Substring(0, 6)
+        CType(PageControl("SiteNameTextBox"), Control).Text = name
+        CType(PageControl("SiteLinkTextBox"), Control).Text = ""
+        Click("addSiteButton_Click")
+        Assert.DoesNotContain(name, SavedNames("site"))
+        Assert.Equal(name, CType(PageControl("SiteNameTextBox"), Control).Text)
+        CType(PageControl("SiteNameTextBox"), Control).Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub PageListsClassifierPrograms()
+        Dim program As New FileInfo(Path.Combine(Engine.SettingsDirectory, "synknown.exe"))
+        Dim offered As List(Of FileInfo) = SynPlugin.GetPlugin("Classifier").Evaluate("GetFiles")
+        offered.Add(program)
+        Try
+            Dim fresh As Control = Activator.CreateInstance(Page().GetType(), OpenApp)
+            Assert.Contains("synknown.exe", CType(fresh.Controls.Find("knownApplicationListBox", True).Single(), ListBox).Items.Cast(Of Object).Select(Function(i) i.ToString()))
+        Finally
+            offered.Remove(program)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PageShowsHelpOnHover()
+        Page().GetType().GetMethod("addSiteButton_MouseEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Page(), {Nothing, EventArgs.Empty})
+        Assert.Equal("Adds the website: say ""open"" and its name to visit it.", Engine.SettingsPanel.Information)
+        Page().GetType().GetMethod("mainTabControl_MouseEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Page(), {Nothing, EventArgs.Empty})
+        Assert.StartsWith("Open App opens programs", Engine.SettingsPanel.Information)
+    End Sub
+
+End Class
