@@ -74,8 +74,11 @@ Public Class OpenAppTests
     End Function
 
     <Fact>
-    Public Sub SendsItsReadyMessage()
+    Public Sub StartsWithItsIconAndReadyMessage()
         Assert.Contains(Engine.Responses, Function(r) r.Message = "Open App is ready")
+        Dim icon As SynIcon = Engine.SettingsPanel.Icons.Single(Function(i) i.Plugin Is OpenApp)
+        Assert.Equal("Open App", icon.Title)
+        Assert.Equal(48, icon.DisplayImage.Width)
     End Sub
 
     <Fact>
@@ -147,6 +150,12 @@ Public Class OpenAppTests
         Dim hung As Process = Process.Start("sleep", "300")
         Try
             Process.Start("kill", "-STOP " & hung.Id).WaitForExit()
+            ' The process stops when it next runs, a moment after the signal is sent.
+            Dim waited As Integer = 0
+            While Not File.ReadAllText("/proc/" & hung.Id & "/stat").Contains(") T ") AndAlso waited < 50
+                Threading.Thread.Sleep(100)
+                waited += 1
+            End While
             Dim before As Integer = Engine.Responses.Count
             Engine.RunServices()
             Assert.Contains(Engine.Responses.Skip(before), Function(r) r.Message = "sir, sleep has stopped responding" AndAlso r.Speak)
