@@ -68,6 +68,11 @@ Public Class OpenAppTests
         Return CType(PageControl(listBox), ListBox).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToList()
     End Function
 
+    Private Function Opened() As String
+        Dim log As String = Path.Combine(Engine.SettingsDirectory, "opened.log")
+        Return If(File.Exists(log), File.ReadAllText(log), "")
+    End Function
+
     Private Function DesktopLog() As String
         Dim log As String = Path.Combine(Engine.SettingsDirectory, "desktop.log")
         Return If(File.Exists(log), File.ReadAllText(log), "")
@@ -109,6 +114,7 @@ Public Class OpenAppTests
         offered.Add(program)
         Try
             Assert.Equal({"Opening HttpStub"}, Type("please open HTTPSTUB"))
+            Assert.DoesNotContain("HttpStub.exe", Opened())
         Finally
             offered.Remove(program)
         End Try
@@ -119,6 +125,35 @@ Public Class OpenAppTests
         Dim name As String = AddProgram()
         File.Delete(Path.Combine(Engine.SettingsDirectory, name))
         Assert.Equal({"I could not open " & name}, Type("open " & name))
+    End Sub
+
+    <Fact>
+    Public Sub OpensAWebsite()
+        Assert.Equal({"Opening Debian"}, Type("open debian"))
+        Assert.Contains("(opens) https://www.debian.org/", Opened())
+    End Sub
+
+    <Fact>
+    Public Sub OpensAFolderFromItsSettings()
+        Assert.Equal({"Opening the folder shared files"}, Type("open shared files"))
+        Assert.Contains("(opens) /usr/share" & vbLf, Opened())
+    End Sub
+
+    <Fact>
+    Public Sub OpensATypedFolder()
+        Assert.Equal({"Opening the folder man"}, Type("open /usr/share/man"))
+        Assert.Contains("(opens) /usr/share/man", Opened())
+    End Sub
+
+    <Fact>
+    Public Sub AMissingFolderIsNotOpened()
+        Assert.Equal({"I could not open the folder nowhere"}, Type("open /no/such/nowhere"))
+    End Sub
+
+    <Fact>
+    Public Sub SearchesTheWebWithAnEngine()
+        Assert.Equal({"Searching Wikipedia for red & green apples"}, Type("search wikipedia for red & green apples"))
+        Assert.Contains("(opens) https://en.wikipedia.org/w/index.php?search=red+%26+green+apples", Opened())
     End Sub
 
     <Fact>

@@ -44,6 +44,8 @@ namespace Syn.Engine
 
         private static bool IsProgram(string target)
         {
+            // A .exe is a program that Mono runs itself, as Windows runs it.
+            if (target.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) && File.Exists(target)) return true;
             if (target.Contains("/")) return File.Exists(target) && access(target, 1) == 0;
             return Find(target) != null;
         }
