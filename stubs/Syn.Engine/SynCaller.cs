@@ -33,7 +33,8 @@ namespace Syn.Engine
         public void Respond(SynResponse response)
         {
             if (response == null) return;
-            Engine?.Show(response);
+            // The host shows what its own callers get; a plug-in's own caller shows a response through DisplayResponse.
+            if (Engine != null && (this == Engine.MainCaller || this == Engine.ServiceCaller)) Engine.Show(response);
             ResponseReceived?.Invoke(this, new ResponseReceivedEventArgs(response));
         }
 
