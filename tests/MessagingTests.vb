@@ -79,7 +79,13 @@ Public Class MessagingTests
                 Loop Until line Is Nothing OrElse line.EndsWith(id)
                 Assert.Equal("assistant@example.org: pong " & id, line)
             End Using
-            Dim reply = Engine.Responses.ToList().Last(Function(r) r.Message = "pong " & id)
+            ' The plug-in shows the reply (DisplayResponse) just after sending it.
+            Dim reply As SynResponse = Nothing
+            For tries As Integer = 1 To 50
+                reply = Engine.Responses.ToList().LastOrDefault(Function(r) r.Message = "pong " & id)
+                If reply IsNot Nothing Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
             Assert.Equal("Replied to anna@example.org", reply.Description)
         Finally
             RemoveHandler Engine.NoPrimaryResponseReceived, answer

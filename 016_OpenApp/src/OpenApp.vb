@@ -200,7 +200,7 @@ Public Class OpenApp
     Public Function ProgramNotRespondingService() As SynResponse
         Try
             For Each runningProcess In Process.GetProcesses
-                If Not SynFunctionUtility.ProcessResponding(runningProcess) Then
+                If Not runningProcess.Responding Then
                     If Not applist.Contains(runningProcess.ProcessName) Then
                         Dim response As New SynResponse
 

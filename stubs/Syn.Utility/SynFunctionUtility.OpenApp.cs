@@ -29,22 +29,6 @@ namespace Syn.Utility
         /// <summary>True when a process of the program with that name (the file name without extension) is running.</summary>
         public static bool ProcessExist(string name) => ProcessesOf(name).Any();
 
-        /// <summary>Whether the process responds. Under Mono Process.Responding is always False, so here a process that
-        /// does not respond is one that is stopped (state T in /proc/&lt;pid&gt;/stat).</summary>
-        public static bool ProcessResponding(Process process)
-        {
-            if (Environment.OSVersion.Platform == PlatformID.Win32NT) return process.Responding;
-            try
-            {
-                var stat = File.ReadAllText("/proc/" + process.Id + "/stat");
-                return stat.Substring(stat.LastIndexOf(')') + 2, 1) != "T";
-            }
-            catch (Exception)
-            {
-                return true;
-            }
-        }
-
         /// <summary>The processes running the program. Windows names a process after its program file; under Mono the name
         /// of a script's or a .exe's process is its interpreter's (sh, mono), so the program is also looked for in the
         /// command line: its first word, or the second after an interpreter.</summary>

@@ -1,0 +1,38 @@
+// Stand-in for the host engine (Syn.Engine): under Mono, Process.Responding is always False. The host patches it so that,
+// as on Windows, a process responds unless it is stopped (state T in /proc/<pid>/stat).
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Reflection;
+using HarmonyLib;
+
+namespace Syn.Engine
+{
+    internal static class ProcessState
+    {
+        private static bool installed;
+
+        public static void Install()
+        {
+            if (installed || Type.GetType("Mono.Runtime") == null) return;
+            var getter = typeof(Process).GetProperty("Responding")?.GetGetMethod();
+            if (getter == null) return;
+            new Harmony("host.process-state").Patch(getter, prefix: new HarmonyMethod(typeof(ProcessState).GetMethod(nameof(Prefix), BindingFlags.NonPublic | BindingFlags.Static)));
+            installed = true;
+        }
+
+        private static bool Prefix(Process __instance, ref bool __result)
+        {
+            try
+            {
+                var stat = File.ReadAllText("/proc/" + __instance.Id + "/stat");
+                __result = stat.Substring(stat.LastIndexOf(')') + 2, 1) != "T";
+            }
+            catch (Exception)
+            {
+                __result = true;
+            }
+            return false;
+        }
+    }
+}
