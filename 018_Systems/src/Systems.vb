@@ -423,7 +423,7 @@ Public Class Systems : Inherits SynPlugin
     ''' <remarks></remarks>
     Public Function ReminderService() As SynResponse
         Try
-            For Each agenda As XmlElement In SettingsFile.GetElementsByTagName("reminder")
+            For Each agenda As XmlElement In SettingsFile.GetElementsByTagName("agenda")
                 ' Every reminder whose time is already past is due. A missing or malformed "time"
                 ' attribute makes DateTime.Parse throw, which ends the scan for this call at the
                 ' outer catch.
@@ -433,8 +433,8 @@ Public Class Systems : Inherits SynPlugin
                     _response.Speak = True
                     'Here we need to remove the item from the agenda and save the settings file
                     Try
-                        For Each _agenda As XmlNode In SettingsFile.GetElementsByTagName("reminder")
-                            If _agenda.InnerText.ToLower = agenda.InnerText Then
+                        For Each _agenda As XmlNode In SettingsFile.GetElementsByTagName("agenda")
+                            If _agenda.InnerText.ToLower = agenda.InnerText.ToLower Then
                                 SettingsFile.DocumentElement.RemoveChild(_agenda)
                                 SaveSettings()
                                 ' Returning here ends both loops right after the document is
