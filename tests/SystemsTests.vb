@@ -328,12 +328,14 @@ Public Class SystemsTests
 
     <Fact>
     Public Sub WarnsOnceOfADriveLowOnSpace()
-        SetField("driveLow", 101)
+        Dim field As FieldInfo = Plugin.GetType().GetField("driveLow", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim original As Object = field.GetValue(Plugin)
+        field.SetValue(Plugin, 101)
         Try
             Assert.Single(RunServices(), Function(m) m.StartsWith("Drive ") AndAlso m.EndsWith(" is running low on space."))
             Assert.DoesNotContain(RunServices(), Function(m) m.StartsWith("Drive "))
         Finally
-            SetField("driveLow", 10)
+            field.SetValue(Plugin, original)
         End Try
     End Sub
 
