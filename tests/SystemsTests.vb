@@ -24,6 +24,12 @@ Public Class SystemsTests
         Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
     End Function
 
+    ''' <summary>What the desktop-opener stand-in has been asked to open so far.</summary>
+    Private Function Opened() As String()
+        Dim file As String = Path.Combine(Engine.SettingsDirectory, "opened.log")
+        Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), New String() {})
+    End Function
+
     Private Sub SetField(name As String, value As Object)
         Plugin.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static).SetValue(Plugin, value)
     End Sub
@@ -92,6 +98,16 @@ Public Class SystemsTests
         Assert.Equal("Opening your music, sir.", Type("open my music").Single())
         Assert.Equal("Opening your pictures, sir.", Type("open my pictures").Single())
         Assert.Equal("Opening your computer, sir.", Type("open my computer").Single())
+        Assert.Contains("(opens) " & Environment.GetFolderPath(Environment.SpecialFolder.MyMusic), Opened())
+        Assert.Contains("(opens) /", Opened())
+    End Sub
+
+    <Fact>
+    Public Sub OpensTheDrives()
+        Assert.Equal("Opening drive C.", Type("open the c drive").Single())
+        Assert.Equal("Opening drive F.", Type("open drive f").Single())
+        Assert.Contains("(opens) c:\", Opened())
+        Assert.Contains("(opens) f:\", Opened())
     End Sub
 
     <Fact>
@@ -99,11 +115,22 @@ Public Class SystemsTests
         Assert.Equal("Opening Programs and Features.", Type("open programs and features").Single())
         Assert.Equal("Opening the disk defragmenter.", Type("open the defragmenter").Single())
         Assert.Equal("Opening the Device Manager.", Type("open the device manager").Single())
+        Assert.Contains("(opens) appwiz.cpl", Opened())
+        Assert.Contains("(opens) dfrgui.exe", Opened())
+        Assert.Contains("(opens) devmgmt.msc", Opened())
     End Sub
 
     <Fact>
     Public Sub OpensTheLogFile()
         Assert.Equal("Opening the log file.", Type("open the log file").Single())
+        Assert.Contains("(opens) " & Path.Combine(Engine.SettingsDirectory, "Log.txt"), Opened())
+    End Sub
+
+    <Fact>
+    Public Sub OpensTheScreenshotFolder()
+        Dim folder As String = Settings.GetElementsByTagName("screenshotfolder").Item(0).InnerText
+        Assert.Equal("Opening the screenshot folder.", Type("open the screenshot folder").Single())
+        Assert.Contains("(opens) " & folder, Opened())
     End Sub
 
     <Fact>
@@ -269,6 +296,16 @@ Public Class SystemsTests
         Dim item As XmlElement = Settings.SelectSingleNode("//clips/item[@value='my clip term']")
         Assert.Equal(Clipboard.GetText(), item.InnerText)
         Assert.Equal(item.InnerText, LoadSaved().SelectSingleNode("//clips/item[@value='my clip term']").InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub RunsASavedClipByItsTerm()
+        Dim item As XmlElement = Settings.CreateElement("item")
+        item.SetAttribute("value", "weekly report")
+        item.InnerText = "/tmp/weekly-report.txt"
+        Settings.GetElementsByTagName("clips").Item(0).AppendChild(item)
+        Assert.Equal("Running your saved clip.", Type("show me the weekly report").Single())
+        Assert.Contains("(opens) /tmp/weekly-report.txt", Opened())
     End Sub
 
     Private Function LoadSaved() As XmlDocument

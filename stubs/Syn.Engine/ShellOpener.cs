@@ -32,7 +32,8 @@ namespace Syn.Engine
             var target = __0.FileName;
             var opener = Find("xdg-open");
             if (opener == null || IsProgram(target)) return true;
-            var info = new ProcessStartInfo(opener, "\"" + target + "\"" + (string.IsNullOrEmpty(__0.Arguments) ? "" : " " + __0.Arguments)) { UseShellExecute = false };
+            // Mono splits the command line shell-style, so a backslash or quote in the target is escaped (as in "c:\").
+            var info = new ProcessStartInfo(opener, "\"" + target.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\"" + (string.IsNullOrEmpty(__0.Arguments) ? "" : " " + __0.Arguments)) { UseShellExecute = false };
             using (var process = Process.Start(info))
             {
                 process.WaitForExit();
