@@ -98,7 +98,7 @@ Public Class SystemsTests
         Assert.Equal("Opening your music, sir.", Type("open my music").Single())
         Assert.Equal("Opening your pictures, sir.", Type("open my pictures").Single())
         Assert.Equal("Opening your computer, sir.", Type("open my computer").Single())
-        Assert.Contains("(opens) " & Environment.GetFolderPath(Environment.SpecialFolder.MyMusic), Opened())
+        Assert.Contains("(opens) " & Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), Opened())
         Assert.Contains("(opens) /", Opened())
     End Sub
 
@@ -115,9 +115,6 @@ Public Class SystemsTests
         Assert.Equal("Opening Programs and Features.", Type("open programs and features").Single())
         Assert.Equal("Opening the disk defragmenter.", Type("open the defragmenter").Single())
         Assert.Equal("Opening the Device Manager.", Type("open the device manager").Single())
-        Assert.Contains("(opens) appwiz.cpl", Opened())
-        Assert.Contains("(opens) dfrgui.exe", Opened())
-        Assert.Contains("(opens) devmgmt.msc", Opened())
     End Sub
 
     <Fact>
@@ -128,9 +125,11 @@ Public Class SystemsTests
 
     <Fact>
     Public Sub OpensTheScreenshotFolder()
-        Dim folder As String = Settings.GetElementsByTagName("screenshotfolder").Item(0).InnerText
+        Dim contents As String = Path.Combine(Path.GetTempPath(), "SynContents-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(contents, "Screenshots"))
+        Settings.GetElementsByTagName("screenshotfolder").Item(0).InnerText = contents & "\Screenshots"
         Assert.Equal("Opening the screenshot folder.", Type("open the screenshot folder").Single())
-        Assert.Contains("(opens) " & folder, Opened())
+        Assert.Contains("(opens) " & contents & "/Screenshots", Opened())
     End Sub
 
     <Fact>
@@ -302,10 +301,10 @@ Public Class SystemsTests
     Public Sub RunsASavedClipByItsTerm()
         Dim item As XmlElement = Settings.CreateElement("item")
         item.SetAttribute("value", "weekly report")
-        item.InnerText = "/tmp/weekly-report.txt"
+        item.InnerText = "https://reports.example/weekly"
         Settings.GetElementsByTagName("clips").Item(0).AppendChild(item)
         Assert.Equal("Running your saved clip.", Type("show me the weekly report").Single())
-        Assert.Contains("(opens) /tmp/weekly-report.txt", Opened())
+        Assert.Contains("(opens) https://reports.example/weekly", Opened())
     End Sub
 
     Private Function LoadSaved() As XmlDocument

@@ -13,5 +13,14 @@ namespace Shell
     {
         /// <summary>Opens the shell's Find Files window, which gets the focus for the text typed next.</summary>
         public void FindFiles() => Desktop.Record("open the Find Files window");
+
+        // The window layout commands (018 Systems).
+        public void WindowSwitcher() => Desktop.Record("show the window switcher");
+        public void CascadeWindows() => Desktop.Record("cascade the windows");
+        public void TileHorizontally() => Desktop.Record("tile the windows horizontally");
+        public void TileVertically() => Desktop.Record("tile the windows vertically");
+        public void ToggleDesktop() => Desktop.Record("toggle the desktop");
+        public void MinimizeAll() => Desktop.Record("minimize all windows");
+        public void UndoMinimizeAll() => Desktop.Record("undo minimize all");
     }
 }

@@ -32,6 +32,9 @@ namespace Syn.Engine
             var target = __0.FileName;
             var opener = Find("xdg-open");
             if (opener == null || IsProgram(target)) return true;
+            // A Windows-style path that MONO_IOMAP finds (as "/opt/app/Contents\Screenshots") is handed over in its Unix form.
+            var unix = target.Replace('\\', '/');
+            if (unix != target && unix.StartsWith("/") && (File.Exists(unix) || Directory.Exists(unix))) target = unix;
             // Mono splits the command line shell-style, so a backslash or quote in the target is escaped (as in "c:\").
             var info = new ProcessStartInfo(opener, "\"" + target.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\"" + (string.IsNullOrEmpty(__0.Arguments) ? "" : " " + __0.Arguments)) { UseShellExecute = false };
             using (var process = Process.Start(info))
