@@ -27,6 +27,7 @@ namespace Syn.Engine
             Current = this;
             ShellOpener.Install();
             ProcessState.Install();
+            UptimeCounter.Install();
             BaseDirectory = Path.GetDirectoryName(typeof(SynEngine).Assembly.Location);
             SettingsDirectory = settingsDirectory ?? Environment.GetEnvironmentVariable("SYN_SETTINGS");
             if (string.IsNullOrEmpty(SettingsDirectory))
