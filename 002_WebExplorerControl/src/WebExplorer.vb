@@ -178,10 +178,9 @@ Public Class WebExplorer
             Return CType(Me.Invoke(New Func(Of String)(Function() GetParagraph(index))), String)
         Else
             Try
-                ' The index is 1-based, and element index-1 is read. ParagraphCount is one less
-                ' than the number of p elements, so with 3 of them only index 1 passes this check.
-                ' Out of range or on error, the result is "".
-                If ParagraphCount() > index Then
+                ' The index is 1-based, and element index-1 is read. Out of range or on error,
+                ' the result is "".
+                If ParagraphCount() >= index Then
                     Dim text As String = Browser.Document.Body.GetElementsByTagName("p")(index - 1).InnerText
                     Return text
                 End If
@@ -238,7 +237,7 @@ Public Class WebExplorer
             If Me.InvokeRequired = True Then
                 Return CType(Me.Invoke(New Func(Of Integer)(Function() ParagraphCount())), Integer)
             Else
-                Return Browser.Document.Body.GetElementsByTagName("p").Count - 1
+                Return Browser.Document.Body.GetElementsByTagName("p").Count
             End If
 
         Catch ex As Exception
@@ -256,7 +255,7 @@ Public Class WebExplorer
             Me.Invoke(New Action(Sub() HighlightParagraph(index)))
         Else
             Try
-                If ParagraphCount() > index Then
+                If ParagraphCount() >= index Then
                     ' This replaces the element's whole inline style.
                     Browser.Document.Body.GetElementsByTagName("p")(index - 1).Style = "; background-color: #ffc;"
                 End If
@@ -291,7 +290,7 @@ Public Class WebExplorer
             Me.Invoke(New Action(Sub() ScrollToParagraph(index)))
         Else
             Try
-                If ParagraphCount() > index Then
+                If ParagraphCount() >= index Then
                     Browser.Document.Body.GetElementsByTagName("p")(index - 1).ScrollIntoView(True)
                 End If
             Catch ex As Exception
