@@ -17,7 +17,7 @@ Public Module HttpStub
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
         listener.Stop()
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HttpStub.exe") & """ " & port)
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Path.GetDirectoryName(GetType(SynEngine).Assembly.Location), "HttpStub.exe") & """ " & port)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         _server = Process.Start(info)
