@@ -5,7 +5,7 @@ Public Class ImageExplorerControlTests
     ''' <summary>The image viewers open now, oldest first.</summary>
     Private ReadOnly Property Viewers As Object
         Get
-            Dim control As Object = SynPlugin.GetPlugin("ImageExplorerControl")
+            Dim control As Object = Engine.Plugins("ImageExplorerControl")
             Return control.ImageExplorerList
         End Get
     End Property
@@ -19,7 +19,7 @@ Public Class ImageExplorerControlTests
 
     ''' <summary>Opens a viewer with the search's results through the media search.</summary>
     Private Function Search(ByVal line As String) As Object
-        SynPlugin.GetPlugin("MediaSearch").SettingsFile.GetElementsByTagName("limit").Item(0).InnerText = "5"
+        Engine.Plugins("MediaSearch").SettingsFile.GetElementsByTagName("limit").Item(0).InnerText = "5"
         Type(line)
         Return Viewers(Viewers.Count - 1)
     End Function

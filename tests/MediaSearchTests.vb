@@ -5,14 +5,14 @@ Public Class MediaSearchTests
 
     Private ReadOnly Property Plugin As Object
         Get
-            Return SynPlugin.GetPlugin("MediaSearch")
+            Return Engine.Plugins("MediaSearch")
         End Get
     End Property
 
     ''' <summary>The image viewers open now, oldest first.</summary>
     Private ReadOnly Property Viewers As Object
         Get
-            Dim control As Object = SynPlugin.GetPlugin("ImageExplorerControl")
+            Dim control As Object = Engine.Plugins("ImageExplorerControl")
             Return control.ImageExplorerList
         End Get
     End Property

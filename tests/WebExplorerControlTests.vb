@@ -4,12 +4,12 @@ Public Class WebExplorerControlTests
 
     ''' <summary>A new WebExplorer window, made as a caller makes one.</summary>
     Private Function NewWindow() As Object
-        Return SynPlugin.GetPlugin("WebExplorerControl").GetType().Assembly.CreateInstance("WebExplorerControl.WebExplorer")
+        Return Engine.Plugins("WebExplorerControl").GetType().Assembly.CreateInstance("WebExplorerControl.WebExplorer")
     End Function
 
     Private ReadOnly Property Windows As Object
         Get
-            Dim list As Object = SynPlugin.GetPlugin("WebExplorerControl").GetType().Assembly.GetType("WebExplorerControl.WebExplorerModule").GetProperty("WebExplorerList").GetValue(Nothing)
+            Dim list As Object = Engine.Plugins("WebExplorerControl").GetType().Assembly.GetType("WebExplorerControl.WebExplorerModule").GetProperty("WebExplorerList").GetValue(Nothing)
             Return list
         End Get
     End Property
