@@ -7,9 +7,6 @@ Imports Syn.Engine
 Public Class WebExplorerControl
     Inherits SynPlugin
 
-    Public Sub New()
-    End Sub
-
 End Class
 
 ''' <summary>

@@ -40,13 +40,9 @@ namespace Google.API.Search
     }
 
     /// <summary>Shared paging over http://ajax.googleapis.com/ajax/services/search/&lt;service&gt;.</summary>
-    public abstract class SearchClient
+    internal static class SearchClient
     {
-        private readonly string referrer;
-
-        protected SearchClient(string referrer) { this.referrer = referrer ?? ""; }
-
-        internal List<SearchResult> Search(string service, string urlField, string keyword, int count)
+        internal static List<SearchResult> Search(string referrer, string service, string urlField, string keyword, int count)
         {
             var results = new List<SearchResult>();
             while (results.Count < count)
@@ -56,7 +52,7 @@ namespace Google.API.Search
                 string address = "http://ajax.googleapis.com/ajax/services/search/" + service + "?v=1.0&q="
                     + Uri.EscapeDataString(keyword) + "&rsz=" + size + "&start=" + results.Count;
                 var request = (HttpWebRequest)WebRequest.Create(address);
-                request.Referer = referrer;
+                request.Referer = referrer ?? "";
                 string text;
                 using (var response = request.GetResponse())
                 using (var reader = new StreamReader(response.GetResponseStream()))
@@ -75,19 +71,23 @@ namespace Google.API.Search
         }
     }
 
-    public class GimageSearchClient : SearchClient
+    public class GimageSearchClient
     {
-        public GimageSearchClient(string referrer) : base(referrer) { }
+        private readonly string referrer;
+
+        public GimageSearchClient(string referrer) { this.referrer = referrer; }
 
         public IList<IImageResult> Search(string keyword, int resultCount) =>
-            Search("images", "unescapedUrl", keyword, resultCount).Cast<IImageResult>().ToList();
+            SearchClient.Search(referrer, "images", "unescapedUrl", keyword, resultCount).Cast<IImageResult>().ToList();
     }
 
-    public class GvideoSearchClient : SearchClient
+    public class GvideoSearchClient
     {
-        public GvideoSearchClient(string referrer) : base(referrer) { }
+        private readonly string referrer;
+
+        public GvideoSearchClient(string referrer) { this.referrer = referrer; }
 
         public IList<IVideoResult> Search(string keyword, int resultCount) =>
-            Search("video", "url", keyword, resultCount).Cast<IVideoResult>().ToList();
+            SearchClient.Search(referrer, "video", "url", keyword, resultCount).Cast<IVideoResult>().ToList();
     }
 }
