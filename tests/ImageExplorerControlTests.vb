@@ -17,6 +17,12 @@ Public Class ImageExplorerControlTests
         End Get
     End Property
 
+    ''' <summary>What the desktop's opener was asked to open.</summary>
+    Private Function Opened() As String
+        Dim log As String = Path.Combine(Engine.SettingsDirectory, "opened.log")
+        Return If(File.Exists(log), File.ReadAllText(log), "")
+    End Function
+
     ''' <summary>Opens a viewer with the search's results through the media search.</summary>
     Private Function Search(ByVal line As String) As Object
         Engine.Plugins("MediaSearch").SettingsFile.GetElementsByTagName("limit").Item(0).InnerText = "5"
@@ -40,6 +46,19 @@ Public Class ImageExplorerControlTests
                 Assert.Equal(Drawing.Imaging.ImageFormat.Jpeg.Guid, image.RawFormat.Guid)
                 Assert.True(image.Width > 200)
             End Using
+            Assert.Contains("(opens) " & file, Opened())
+        Finally
+            viewer.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpenItemOpensAVideoItemsAddress()
+        Dim viewer As Object = Search("search videos of cats")
+        Try
+            Dim address As String = viewer.ImageExplorerItemList(2).ImageUrl
+            Assert.Equal({"Opening item 3"}, Type("open item 3"))
+            Assert.Contains("(opens) " & address, Opened())
         Finally
             viewer.Close()
         End Try
@@ -50,8 +69,10 @@ Public Class ImageExplorerControlTests
         Dim viewer As Object = Search("search images of cats")
         Try
             Dim before As String = OpenedImage
+            Dim log As String = Opened()
             Assert.Equal({"Opening item 40"}, Type("open item 40"))
             Assert.Equal(before, OpenedImage)
+            Assert.Equal(log, Opened())
         Finally
             viewer.Close()
         End Try
