@@ -10,15 +10,8 @@ Public Class YahooWeatherTests
         End Get
     End Property
 
-    ''' <summary>The plug-in's settings page, shown in the settings panel.</summary>
-    Private Shared Function Page() As Control
-        Dim icon = Engine.SettingsPanel.Icons.First(Function(i) i.Plugin Is Plugin)
-        Engine.SettingsPanel.ShowPage(icon)
-        Return icon.Page
-    End Function
-
     Private Shared Function Find(Of T As Control)(ByVal name As String) As T
-        Return CType(Page().Controls.Find(name, True).Single(), T)
+        Return CType(Pages.Find(OpenPage("YahooWeather"), name), T)
     End Function
 
     Private Shared Function Saved() As XElement
