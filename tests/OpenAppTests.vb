@@ -208,68 +208,64 @@ Public Class OpenAppTests
         Assert.Contains("open shared files", choices)
     End Sub
 
+    ''' <summary>Types a new entry's name and link on the page and clicks its Add button; returns the name.</summary>
+    Private Function AddOnPage(ByVal prefix As String, ByVal nameBox As String, ByVal linkBox As String, ByVal link As String, ByVal addClick As String) As String
+        Dim name As String = prefix & Guid.NewGuid.ToString("N").Substring(0, 6)
+        CType(PageControl(nameBox), Control).Text = name
+        CType(PageControl(linkBox), Control).Text = link
+        Click(addClick)
+        Return name
+    End Function
+
+    ''' <summary>Selects the entry in the page's list and clicks its Remove button.</summary>
+    Private Sub RemoveOnPage(ByVal listName As String, ByVal name As String, ByVal removeClick As String)
+        Dim list As ListBox = PageControl(listName)
+        list.SelectedIndex = ListTexts(listName).IndexOf(name)
+        Click(removeClick)
+    End Sub
+
     <Fact>
     Public Sub PageAddsAndRemovesAProgram()
-        Dim name As String = "Page Program " & Guid.NewGuid.ToString("N").Substring(0, 6)
-        CType(PageControl("AppNameTextBox"), Control).Text = name
-        CType(PageControl("AppLinkTextBox"), Control).Text = "/usr/bin/xclock"
-        Click("addProgramButton_Click")
+        Dim name As String = AddOnPage("Page Program ", "AppNameTextBox", "AppLinkTextBox", "/usr/bin/xclock", "addProgramButton_Click")
         Assert.Contains(name, SavedNames("app"))
         Assert.Contains(name, ListTexts("AppListBox"))
         Assert.Contains("open " & name, Engine.SpeechRecognizer.Choices)
         Assert.Equal("", CType(PageControl("AppNameTextBox"), Control).Text)
 
-        Dim list As ListBox = PageControl("AppListBox")
-        list.SelectedIndex = ListTexts("AppListBox").IndexOf(name)
-        Click("removeProgramButton_Click")
+        RemoveOnPage("AppListBox", name, "removeProgramButton_Click")
         Assert.DoesNotContain(name, SavedNames("app"))
         Assert.DoesNotContain(name, ListTexts("AppListBox"))
     End Sub
 
     <Fact>
     Public Sub PageAddsAndRemovesAWebsite()
-        Dim name As String = "Page Site " & Guid.NewGuid.ToString("N").Substring(0, 6)
-        CType(PageControl("SiteNameTextBox"), Control).Text = name
-        CType(PageControl("SiteLinkTextBox"), Control).Text = "http://example.org/"
-        Click("addSiteButton_Click")
+        Dim name As String = AddOnPage("Page Site ", "SiteNameTextBox", "SiteLinkTextBox", "http://example.org/", "addSiteButton_Click")
         Assert.Contains(name, SavedNames("site"))
         Assert.Contains("open " & name, Engine.SpeechRecognizer.Choices)
 
-        Dim list As ListBox = PageControl("SiteContainer")
-        list.SelectedIndex = ListTexts("SiteContainer").IndexOf(name)
-        Click("removeWebsiteButton_Click")
+        RemoveOnPage("SiteContainer", name, "removeWebsiteButton_Click")
         Assert.DoesNotContain(name, SavedNames("site"))
         Assert.DoesNotContain(name, ListTexts("SiteContainer"))
     End Sub
 
     <Fact>
     Public Sub PageAddsAndRemovesAFolder()
-        Dim name As String = "Page Folder " & Guid.NewGuid.ToString("N").Substring(0, 6)
-        CType(PageControl("FolderNameTextBox"), Control).Text = name
-        CType(PageControl("FolderPathTextBox"), Control).Text = "/usr"
-        Click("addFolderButton_Click")
+        Dim name As String = AddOnPage("Page Folder ", "FolderNameTextBox", "FolderPathTextBox", "/usr", "addFolderButton_Click")
         Assert.Contains(name, SavedNames("folder"))
         Assert.Contains(name, ListTexts("FolderContainer"))
 
-        Dim list As ListBox = PageControl("FolderContainer")
-        list.SelectedIndex = ListTexts("FolderContainer").IndexOf(name)
-        Click("removeFolderButton_Click")
+        RemoveOnPage("FolderContainer", name, "removeFolderButton_Click")
         Assert.DoesNotContain(name, SavedNames("folder"))
     End Sub
 
     <Fact>
     Public Sub PageAddsASearchEngineThatSearches()
-        Dim name As String = "Engine" & Guid.NewGuid.ToString("N").Substring(0, 6)
-        CType(PageControl("SearchNameBox"), Control).Text = name
-        CType(PageControl("SearchLinkBox"), Control).Text = "http://example.org/?q="
-        Click("addSearchEngineButton_Click")
+        Dim name As String = AddOnPage("Engine", "SearchNameBox", "SearchLinkBox", "http://example.org/?q=", "addSearchEngineButton_Click")
         Assert.Contains(name, SavedNames("search"))
         Assert.Contains(name, ListTexts("SearchListContainer"))
         Assert.DoesNotContain("open " & name, Engine.SpeechRecognizer.Choices)
 
-        Dim list As ListBox = PageControl("SearchListContainer")
-        list.SelectedIndex = ListTexts("SearchListContainer").IndexOf(name)
-        Click("removeSearchEngineButton_Click")
+        RemoveOnPage("SearchListContainer", name, "removeSearchEngineButton_Click")
         Assert.DoesNotContain(name, SavedNames("search"))
     End Sub
 
