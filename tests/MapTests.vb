@@ -55,11 +55,11 @@ Public Class MapTests
     End Sub
 
     <Fact>
-    Public Sub ShowOpensTheMapOfThePlace()
-        Assert.Equal({"Showing Lisbon on the map."}, Type("show Lisbon on the map"))
+    Public Sub MapOfOpensTheMapOfThePlace()
+        Assert.Equal({"Showing Lisbon."}, Type("map of Lisbon"))
         Dim panel As Form = Panels().Single()
         Assert.True(panel.Visible)
-        Assert.Equal("Lisbon on the map - OpenStreetMap - zoom 12", Shown(panel))
+        Assert.Equal("Lisbon - OpenStreetMap - zoom 12", Shown(panel))
     End Sub
 
     <Fact>

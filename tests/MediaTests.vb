@@ -198,6 +198,24 @@ Public Class MediaTests
     End Sub
 
     <Fact>
+    Public Sub ThePlayerWindowShowsOnlyWhileThePageSaysToDisplayIt()
+        Dim page As Object = Engine.SettingsPanel.Icons.Single(Function(i) i.Plugin Is Plugin).Page
+        Dim box As Object = page.Controls.Find("displayFormCheckBox", True)(0)
+        Try
+            Plugin.MediaForm.Hide()
+            box.Checked = False
+            Assert.Equal({"Playing your music."}, Host.Type("play music"))
+            Assert.StartsWith("Playing: ", CStr(Player.Text))
+            Assert.False(Plugin.MediaForm.Visible)
+            box.Checked = True
+            Host.Type("play music")
+            Assert.True(Plugin.MediaForm.Visible)
+        Finally
+            box.Checked = True
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub IntegrationFollowsThePageSetting()
         Dim gear As Object = Activator.CreateInstance(Plugin.GetType().GetNestedType("MediaGear"))
         Dim send As MethodInfo = gear.GetType().GetMethod("SendShortcutKey", BindingFlags.NonPublic Or BindingFlags.Instance)

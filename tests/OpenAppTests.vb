@@ -181,7 +181,7 @@ Public Class OpenAppTests
     End Sub
 
     <Fact>
-    Public Sub ReportsAProgramThatHasStoppedResponding()
+    Public Sub ReportsAProgramThatHasStoppedRespondingOnce()
         Dim hung As Process = Process.Start("sleep", "300")
         Try
             Process.Start("kill", "-STOP " & hung.Id).WaitForExit()
@@ -191,9 +191,12 @@ Public Class OpenAppTests
                 Threading.Thread.Sleep(100)
                 waited += 1
             End While
+            ' Each poll names one stopped program not yet named, so it is named once over several polls.
             Dim before As Integer = Engine.Responses.Count
-            Engine.RunServices()
-            Assert.Contains(Engine.Responses.Skip(before), Function(r) r.Message = "sir, sleep has stopped responding" AndAlso r.Speak)
+            For poll As Integer = 1 To 5
+                Engine.RunServices()
+            Next
+            Assert.Single(Engine.Responses.Skip(before), Function(r) r.Message = "sir, sleep has stopped responding" AndAlso r.Speak)
         Finally
             hung.Kill()
         End Try

@@ -30,6 +30,19 @@ Public Class SystemsTests
         Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), New String() {})
     End Function
 
+    ''' <summary>Types a line and returns what the host printed for it.</summary>
+    Private Function Printed(ByVal line As String) As String
+        Dim output As TextWriter = Console.Out
+        Dim writer As New StringWriter()
+        Console.SetOut(writer)
+        Try
+            Type(line)
+        Finally
+            Console.SetOut(output)
+        End Try
+        Return writer.ToString()
+    End Function
+
     Private Sub SetField(name As String, value As Object)
         Plugin.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static).SetValue(Plugin, value)
     End Sub
@@ -88,7 +101,9 @@ Public Class SystemsTests
 
     <Fact>
     Public Sub ChecksTheInternet()
-        Dim expected As String = If(Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable(), "You are connected to the internet.", "You are not connected to the internet.")
+        ' Connected when an interface other than the loopback is up.
+        Dim connected As Boolean = Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces().Any(Function(n) n.OperationalStatus = Net.NetworkInformation.OperationalStatus.Up AndAlso n.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback)
+        Dim expected As String = If(connected, "You are connected to the internet.", "You are not connected to the internet.")
         Assert.Equal(expected, Type("is the internet available").Single())
     End Sub
 
@@ -264,9 +279,11 @@ Public Class SystemsTests
     Public Sub TurnsTheVoiceOffAndOnAndStopsSpeaking()
         Assert.Equal("Voice output is off.", Type("turn off your voice").Single())
         Assert.False(Engine.SpeechSynthesizer.SpeechPermission)
+        Assert.DoesNotContain("(says)", Printed("list the voice choices"))
         Assert.Equal("Voice output is already off.", Type("voice off").Single())
         Assert.Equal("Voice output is on.", Type("turn on your voice").Single())
         Assert.True(Engine.SpeechSynthesizer.SpeechPermission)
+        Assert.Contains("(says) Here are the phrases I listen for.", Printed("list the voice choices"))
         Assert.Equal("I have stopped speaking.", Type("stop speaking").Single())
     End Sub
 

@@ -6,14 +6,15 @@ Public Class TranslatorTests
     Public Sub ToggleShowsAndSavesEnabled()
         Dim toggle As CheckBox = Find(OpenPage("Translator"), "enableTranslationCheckBox")
         Assert.Equal("Translator", IconOf("Translator").Title)
-        Assert.Equal("Enable Translation", toggle.Text)
         Assert.Equal(CBool(SavedElement("Translator", "enabled").InnerText), toggle.Checked)
 
         toggle.Checked = Not toggle.Checked
         Assert.Equal(toggle.Checked.ToString, SavedElement("Translator", "enabled").InnerText)
+        Assert.Equal(If(toggle.Checked, "On", "Off"), toggle.Text)
         Assert.Equal(toggle.Checked, CType(Find(NewPage("Translator"), "enableTranslationCheckBox"), CheckBox).Checked)
         toggle.Checked = Not toggle.Checked
         Assert.Equal(toggle.Checked.ToString, SavedElement("Translator", "enabled").InnerText)
+        Assert.Equal(If(toggle.Checked, "On", "Off"), toggle.Text)
     End Sub
 
     <Fact>

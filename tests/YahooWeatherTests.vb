@@ -60,9 +60,11 @@ Public Class YahooWeatherTests
     End Sub
 
     <Fact>
-    Public Sub WeatherWithAWoeidThatIsNoNumberGivesTheErrorReply()
+    Public Sub WeatherWithAWoeidThatIsNoNumberOrNoKnownPlaceGivesTheErrorReply()
         Try
             SetSetting("woeid", "nowhere")
+            Assert.Equal({"Sorry, I could not get the weather."}, Type("what is the weather"))
+            SetSetting("woeid", "12345")
             Assert.Equal({"Sorry, I could not get the weather."}, Type("what is the weather"))
         Finally
             SetSetting("woeid", "2487956")

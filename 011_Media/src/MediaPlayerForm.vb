@@ -19,6 +19,18 @@ Public Class MediaPlayerForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' While the display setting is False the window stays hidden; the player in it still plays.
+    ''' </summary>
+    Protected Overrides Sub SetVisibleCore(ByVal value As Boolean)
+        Try
+            If value AndAlso Not CBool(myOwner.SettingsFile.GetElementsByTagName("display").Item(0).InnerText) Then value = False
+        Catch ex As Exception
+            SynLogger.Log(Me, "SetVisibleCore", ex)
+        End Try
+        MyBase.SetVisibleCore(value)
+    End Sub
+
     Private Sub Engine_Stopping(sender As Object, e As EventArgs)
         engineStopping = True
     End Sub

@@ -206,11 +206,8 @@ Public Class OpenApp
 
                         response.Message = SynText.Generate(Me, "ProgramNotRespondingService", Engine.MainCaller.User.Title, runningProcess.ProcessName)
                         response.Speak = True
+                        applist.Add(runningProcess.ProcessName)
                         Return response
-                    Else
-                        ' A process that is already in applist is removed, so it can be reported
-                        ' on a later poll.
-                        If applist.Contains(runningProcess.ProcessName) Then applist.Remove(runningProcess.ProcessName)
                     End If
                 End If
             Next

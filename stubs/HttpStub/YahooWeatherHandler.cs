@@ -1,7 +1,7 @@
 // Stands in for: the Yahoo weather RSS feed, GET http://xml.weather.yahoo.com/forecastrss?w=<woeid>
 // (also weather.yahooapis.com/forecastrss), read by 005 YahooWeather (YahooWeatherModule).
 // The feed is built from data/places.xml for the woeid asked for; the forecast days and times
-// follow the place's local clock. An unknown woeid gives a channel without an item.
+// follow the place's local clock. An unknown woeid gives an error item ("City not found") with no weather in it.
 using System;
 using System.Globalization;
 using System.Linq;
@@ -36,7 +36,9 @@ namespace HttpStub
             if (place == null)
             {
                 channel.Add(new XElement("title", "Yahoo! Weather - Error"),
-                    new XElement("description", "Yahoo! Weather Error"));
+                    new XElement("description", "Yahoo! Weather Error"),
+                    new XElement("item", new XElement("title", "City not found"),
+                        new XElement("description", "No weather is known for the place " + woeid + ".")));
                 return Reply.Xml(new XDocument(rss));
             }
 

@@ -282,13 +282,13 @@ namespace Syn.Engine
             finally { CurrentInvocation = previous; }
         }
 
-        /// <summary>Shows a response: its text on standard output, and the spoken text or image where it has one.</summary>
+        /// <summary>Shows a response: its text on standard output, the spoken text (while speech is permitted) or image where it has one.</summary>
         internal void Show(SynResponse response)
         {
             if (response == null || string.IsNullOrEmpty(response.Message)) return;
             Responses.Add(response);
             Console.WriteLine(response.Message);
-            if (response.Speak && !string.IsNullOrEmpty(response.ToSpeak) && response.ToSpeak != response.Message)
+            if (SpeechSynthesizer.SpeechPermission && response.Speak && !string.IsNullOrEmpty(response.ToSpeak) && response.ToSpeak != response.Message)
                 Console.WriteLine("(says) " + response.ToSpeak);
             if (!string.IsNullOrEmpty(response.ImagePath)) Console.WriteLine("(image) " + response.ImagePath);
         }

@@ -61,8 +61,9 @@ namespace Syn.Utility
         /// <summary>Opens the computer's view: the root of the file system.</summary>
         public static void OpenMyComputer() => StartProcess(Path.GetPathRoot(Environment.CurrentDirectory));
 
-        /// <summary>True when a network connection is up.</summary>
-        public static bool IsInternetAvailable => NetworkInterface.GetIsNetworkAvailable();
+        /// <summary>True when a network interface other than the loopback is up.</summary>
+        public static bool IsInternetAvailable => NetworkInterface.GetAllNetworkInterfaces()
+            .Any(n => n.OperationalStatus == OperationalStatus.Up && n.NetworkInterfaceType != NetworkInterfaceType.Loopback);
 
         /// <summary>Records that an address-echo service would be asked; returns this machine's own address.</summary>
         public static string GetExternalIP()

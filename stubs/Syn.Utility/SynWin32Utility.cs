@@ -7,17 +7,10 @@ namespace Syn.Utility
 {
     public static partial class SynWin32Utility
     {
-        /// <summary>The picture last set as the wallpaper.</summary>
-        public static string Wallpaper { get; private set; } = "";
-
         /// <summary>True when the window is the application's active window.</summary>
         public static bool WindowIsFocused(IntPtr handle) => Form.ActiveForm != null && Form.ActiveForm.Handle == handle;
 
-        public static void SetWallpaper(string path)
-        {
-            Wallpaper = path;
-            Desktop.Record("set the wallpaper to " + path);
-        }
+        public static void SetWallpaper(string path) => Desktop.Record("set the wallpaper to " + path);
 
         public static void MinimizeWindow(IntPtr handle) => Desktop.Record("minimize window " + handle);
         public static void MinimizeWindow(int handle) => MinimizeWindow(new IntPtr(handle));

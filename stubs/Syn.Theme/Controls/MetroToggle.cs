@@ -3,9 +3,16 @@ using System.Windows.Forms;
 
 namespace Syn.Theme.Controls
 {
-    /// <summary>An on/off switch. <see cref="CheckBox.Checked"/> is the state; the text is left as set.</summary>
+    /// <summary>An on/off switch. <see cref="CheckBox.Checked"/> is the state; the text follows it.</summary>
     public class MetroToggle : CheckBox
     {
+        /// <summary>"On" when checked, "Off" when not, whatever text it was given.</summary>
+        public override string Text
+        {
+            get => Checked ? "On" : "Off";
+            set => base.Text = value;
+        }
+
         /// <summary>Whether the switch can take the focus.</summary>
         public bool UseSelectable
         {
