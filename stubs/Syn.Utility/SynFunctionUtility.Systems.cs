@@ -61,16 +61,18 @@ namespace Syn.Utility
         /// <summary>Opens the computer's view: the root of the file system.</summary>
         public static void OpenMyComputer() => StartProcess(Path.GetPathRoot(Environment.CurrentDirectory));
 
+        /// <summary>The network interfaces that are up, other than the loopback.</summary>
+        private static IEnumerable<NetworkInterface> ExternalInterfaces() => NetworkInterface.GetAllNetworkInterfaces()
+            .Where(n => n.OperationalStatus == OperationalStatus.Up && n.NetworkInterfaceType != NetworkInterfaceType.Loopback);
+
         /// <summary>True when a network interface other than the loopback is up.</summary>
-        public static bool IsInternetAvailable => NetworkInterface.GetAllNetworkInterfaces()
-            .Any(n => n.OperationalStatus == OperationalStatus.Up && n.NetworkInterfaceType != NetworkInterfaceType.Loopback);
+        public static bool IsInternetAvailable => ExternalInterfaces().Any();
 
         /// <summary>Records that an address-echo service would be asked; returns this machine's own address.</summary>
         public static string GetExternalIP()
         {
             Desktop.Record("ask a web service for the external IP address");
-            var address = NetworkInterface.GetAllNetworkInterfaces()
-                .Where(n => n.OperationalStatus == OperationalStatus.Up && n.NetworkInterfaceType != NetworkInterfaceType.Loopback)
+            var address = ExternalInterfaces()
                 .SelectMany(n => n.GetIPProperties().UnicastAddresses)
                 .FirstOrDefault(a => a.Address.AddressFamily == AddressFamily.InterNetwork);
             return address?.Address.ToString() ?? "127.0.0.1";
