@@ -18,6 +18,8 @@ Public Module Host
                 Environment.SetEnvironmentVariable("SYN_SETTINGS", settings)
                 Environment.SetEnvironmentVariable("PATH", Path.Combine(Path.GetDirectoryName(GetType(SynEngine).Assembly.Location), "opener") & ":" & Environment.GetEnvironmentVariable("PATH"))
                 _engine = New SynEngine(settings)
+                ' Classifier scans the Start Menu when it loads, so the tests' own Start-menu program is put there first.
+                OpenAppTests.AddStartMenuProgram()
                 _engine.Load()
             End If
             Return _engine

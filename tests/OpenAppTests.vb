@@ -106,18 +106,44 @@ Public Class OpenAppTests
         Assert.Equal({"I could not close " & name & ", it is not running"}, Type("close " & name))
     End Sub
 
+    ''' <summary>The name of the tests' own Start-menu program.</summary>
+    Friend Const StartMenuProgram As String = "synstartmenu"
+
+    ''' <summary>
+    ''' Puts a shortcut in a subfolder of the Start Menu whose target is a program of the tests' own, a script named
+    ''' synstartmenu.exe in the settings folder that leaves synstartmenu.exe.ran beside itself when it runs.
+    ''' </summary>
+    Friend Shared Sub AddStartMenuProgram()
+        Dim program As String = Path.Combine(Engine.SettingsDirectory, StartMenuProgram & ".exe")
+        File.WriteAllText(program, "#!/bin/sh" & vbLf & "touch """ & program & ".ran""" & vbLf)
+        Process.Start("chmod", "+x " & program).WaitForExit()
+        ' A shortcut file: its 0x4C-byte header with HasLinkInfo set, then a LinkInfo whose local base path is the
+        ' target and whose common path suffix is empty.
+        Dim header(&H4B) As Byte
+        BitConverter.GetBytes(&H4C).CopyTo(header, 0)
+        BitConverter.GetBytes(2).CopyTo(header, &H14)
+        Dim target As Byte() = Text.Encoding.UTF8.GetBytes(program & vbNullChar & vbNullChar)
+        Dim link As New List(Of Byte)(header)
+        For Each value As Integer In {28 + target.Length, 28, 1, 0, 28, 0, 28 + target.Length - 1}
+            link.AddRange(BitConverter.GetBytes(value))
+        Next
+        link.AddRange(target)
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu), "Programs", "Tools")
+        Directory.CreateDirectory(folder)
+        File.WriteAllBytes(Path.Combine(folder, "Start Menu Probe.lnk"), link.ToArray())
+    End Sub
+
     <Fact>
-    Public Sub OpensAProgramClassifierOffers()
-        ' A Start-menu program as Classifier lists it; this one, run without arguments, prints its usage and ends.
-        Dim program As New FileInfo(Path.Combine(Engine.BaseDirectory, "HttpStub.exe"))
-        Dim offered As List(Of FileInfo) = SynPlugin.GetPlugin("Classifier").Evaluate("GetFiles")
-        offered.Add(program)
-        Try
-            Assert.Equal({"Opening HttpStub"}, Type("please open HTTPSTUB"))
-            Assert.DoesNotContain("HttpStub.exe", Opened())
-        Finally
-            offered.Remove(program)
-        End Try
+    Public Sub OpensAStartMenuProgram()
+        ' The host put the shortcut in the Start Menu before it loaded the plug-ins (AddStartMenuProgram).
+        Dim ran As String = Path.Combine(Engine.SettingsDirectory, StartMenuProgram & ".exe.ran")
+        Assert.Equal({"Opening " & StartMenuProgram}, Type("open " & StartMenuProgram))
+        Dim waited As Integer = 0
+        While Not File.Exists(ran) AndAlso waited < 50
+            Threading.Thread.Sleep(100)
+            waited += 1
+        End While
+        Assert.True(File.Exists(ran))
     End Sub
 
     <Fact>

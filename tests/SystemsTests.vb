@@ -393,9 +393,28 @@ Public Class SystemsTests
     End Sub
 
     <Fact>
-    Public Sub GivesNoBatteryNoticeWhereThePowerStatusIsUnknown()
-        Assert.DoesNotContain(RunServices(), Function(m) m.Contains("battery"))
-        Assert.Contains("Systems.SystemPowerStatus: NotImplementedException", File.ReadAllText(Path.Combine(Engine.SettingsDirectory, "Log.txt")))
+    Public Sub WarnsOnceOfALowBatteryAndNotWithoutOne()
+        ' The battery is read from the power-supply folder that SYN_POWER_SUPPLY names, as Linux lays it out.
+        Dim supplies As String = Path.Combine(Engine.SettingsDirectory, "power_supply")
+        Directory.CreateDirectory(Path.Combine(supplies, "AC"))
+        File.WriteAllText(Path.Combine(supplies, "AC", "type"), "Mains")
+        Environment.SetEnvironmentVariable("SYN_POWER_SUPPLY", supplies)
+        Try
+            Assert.DoesNotContain(RunServices(), Function(m) m.Contains("battery"))
+            Dim battery As String = Path.Combine(supplies, "BAT0")
+            Directory.CreateDirectory(battery)
+            Dim values As New Dictionary(Of String, String) From {{"type", "Battery"}, {"capacity", "20"}, {"status", "Discharging"}, {"energy_now", "30000000"}, {"power_now", "20000000"}}
+            For Each value In values
+                File.WriteAllText(Path.Combine(battery, value.Key), value.Value & vbLf)
+            Next
+            Dim said As New List(Of String)
+            For poll As Integer = 1 To 3
+                said.AddRange(RunServices())
+            Next
+            Assert.Single(said, Function(m) m = "sir, the battery is low, 1 hour and 30 minutes left. Please plug in the power cord.")
+        Finally
+            Environment.SetEnvironmentVariable("SYN_POWER_SUPPLY", Nothing)
+        End Try
     End Sub
 
     <Fact>

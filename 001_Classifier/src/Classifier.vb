@@ -34,9 +34,7 @@ Public Class Classifier : Inherits SynPlugin
             CountryDocument = New XmlDocument
             Files = New List(Of FileInfo)
             Dim CollectedNames As New List(Of String)
-            ' Scans every subfolder of the current user's Start Menu, reading only .lnk files. With
-            ' no Start Menu (an empty path) the scan is skipped.
-            If System.Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) <> "" Then
+            ' Scans every subfolder of the current user's Start Menu, reading only .lnk files.
             For Each File As String In My.Computer.FileSystem.GetFiles(System.Environment.GetFolderPath(Environment.SpecialFolder.StartMenu), FileIO.SearchOption.SearchAllSubDirectories, "*.lnk")
                 Dim ShortcutFile As New ShortcutFile(File)
                 Try
@@ -50,7 +48,6 @@ Public Class Classifier : Inherits SynPlugin
                 Catch ex As Exception
                 End Try
             Next
-            End If
             ' If Country.xml is missing or unreadable, the exception jumps to the outer Catch. The
             ' parsers below are then never registered and no ready message is sent.
             CountryDocument.Load(Engine.SettingsDirectory & "\\Country.xml")

@@ -28,6 +28,8 @@ namespace Syn.Engine
             ShellOpener.Install();
             ProcessState.Install();
             UptimeCounter.Install();
+            BatteryStatus.Install();
+            StartMenuFolder.Install();
             BaseDirectory = Path.GetDirectoryName(typeof(SynEngine).Assembly.Location);
             SettingsDirectory = settingsDirectory ?? Environment.GetEnvironmentVariable("SYN_SETTINGS");
             if (string.IsNullOrEmpty(SettingsDirectory))
