@@ -78,6 +78,15 @@ Public Class OpenAppTests
         Return If(File.Exists(log), File.ReadAllText(log), "")
     End Function
 
+    ''' <summary>Waits, up to five seconds, until the condition holds.</summary>
+    Private Sub WaitUntil(ByVal condition As Func(Of Boolean))
+        Dim waited As Integer = 0
+        While Not condition() AndAlso waited < 50
+            Threading.Thread.Sleep(100)
+            waited += 1
+        End While
+    End Sub
+
     <Fact>
     Public Sub StartsWithItsIconAndReadyMessage()
         Assert.Contains(Engine.Responses, Function(r) r.Message = "Open App is ready")
@@ -138,11 +147,7 @@ Public Class OpenAppTests
         ' The host put the shortcut in the Start Menu before it loaded the plug-ins (AddStartMenuProgram).
         Dim ran As String = Path.Combine(Engine.SettingsDirectory, StartMenuProgram & ".exe.ran")
         Assert.Equal({"Opening " & StartMenuProgram}, Type("open " & StartMenuProgram))
-        Dim waited As Integer = 0
-        While Not File.Exists(ran) AndAlso waited < 50
-            Threading.Thread.Sleep(100)
-            waited += 1
-        End While
+        WaitUntil(Function() File.Exists(ran))
         Assert.True(File.Exists(ran))
     End Sub
 
@@ -212,11 +217,7 @@ Public Class OpenAppTests
         Try
             Process.Start("kill", "-STOP " & hung.Id).WaitForExit()
             ' The process stops when it next runs, a moment after the signal is sent.
-            Dim waited As Integer = 0
-            While Not File.ReadAllText("/proc/" & hung.Id & "/stat").Contains(") T ") AndAlso waited < 50
-                Threading.Thread.Sleep(100)
-                waited += 1
-            End While
+            WaitUntil(Function() File.ReadAllText("/proc/" & hung.Id & "/stat").Contains(") T "))
             ' Each poll names one stopped program not yet named, so it is named once over several polls.
             Dim before As Integer = Engine.Responses.Count
             For poll As Integer = 1 To 5

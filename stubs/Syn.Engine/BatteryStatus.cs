@@ -48,8 +48,9 @@ namespace Syn.Engine
         {
             var left = Read(battery, "energy_now") ?? Read(battery, "charge_now");
             var rate = Read(battery, "power_now") ?? Read(battery, "current_now");
-            if (left == null || rate == null || double.Parse(rate, CultureInfo.InvariantCulture) <= 0) return -1;
-            return (int)(double.Parse(left, CultureInfo.InvariantCulture) / double.Parse(rate, CultureInfo.InvariantCulture) * 3600);
+            if (left == null || rate == null) return -1;
+            var perHour = double.Parse(rate, CultureInfo.InvariantCulture);
+            return perHour <= 0 ? -1 : (int)(double.Parse(left, CultureInfo.InvariantCulture) / perHour * 3600);
         }
 
         /// <summary>The trimmed text of one of the supply's files, or null when it has none.</summary>
