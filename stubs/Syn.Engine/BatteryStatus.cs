@@ -9,23 +9,17 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using HarmonyLib;
 
 namespace Syn.Engine
 {
     internal static class BatteryStatus
     {
-        private static bool installed;
         private static ConstructorInfo constructor;
 
         public static void Install()
         {
-            if (installed || Type.GetType("Mono.Runtime") == null) return;
-            var getter = typeof(SystemInformation).GetProperty("PowerStatus")?.GetGetMethod();
             constructor = typeof(PowerStatus).GetConstructors(BindingFlags.NonPublic | BindingFlags.Instance).FirstOrDefault(c => c.GetParameters().Length == 5);
-            if (getter == null || constructor == null) return;
-            new Harmony("host.battery-status").Patch(getter, prefix: new HarmonyMethod(typeof(BatteryStatus).GetMethod(nameof(Prefix), BindingFlags.NonPublic | BindingFlags.Static)));
-            installed = true;
+            if (constructor != null) RuntimePatch.Prefix(typeof(SystemInformation).GetProperty("PowerStatus")?.GetGetMethod(), typeof(BatteryStatus));
         }
 
         private static bool Prefix(ref PowerStatus __result)

@@ -3,23 +3,12 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using System.Reflection;
-using HarmonyLib;
 
 namespace Syn.Engine
 {
     internal static class ProcessState
     {
-        private static bool installed;
-
-        public static void Install()
-        {
-            if (installed || Type.GetType("Mono.Runtime") == null) return;
-            var getter = typeof(Process).GetProperty("Responding")?.GetGetMethod();
-            if (getter == null) return;
-            new Harmony("host.process-state").Patch(getter, prefix: new HarmonyMethod(typeof(ProcessState).GetMethod(nameof(Prefix), BindingFlags.NonPublic | BindingFlags.Static)));
-            installed = true;
-        }
+        public static void Install() => RuntimePatch.Prefix(typeof(Process).GetProperty("Responding")?.GetGetMethod(), typeof(ProcessState));
 
         private static bool Prefix(Process __instance, ref bool __result)
         {

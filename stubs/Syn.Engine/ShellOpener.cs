@@ -9,22 +9,12 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Runtime.InteropServices;
-using HarmonyLib;
 
 namespace Syn.Engine
 {
     internal static class ShellOpener
     {
-        private static bool installed;
-
-        public static void Install()
-        {
-            if (installed || Type.GetType("Mono.Runtime") == null) return;
-            var method = typeof(Process).GetMethod("StartWithShellExecuteEx", BindingFlags.NonPublic | BindingFlags.Instance);
-            if (method == null) return;
-            new Harmony("host.shell-opener").Patch(method, prefix: new HarmonyMethod(typeof(ShellOpener).GetMethod(nameof(Prefix), BindingFlags.NonPublic | BindingFlags.Static)));
-            installed = true;
-        }
+        public static void Install() => RuntimePatch.Prefix(typeof(Process).GetMethod("StartWithShellExecuteEx", BindingFlags.NonPublic | BindingFlags.Instance), typeof(ShellOpener));
 
         /// <summary>Runs the opener for a target that is no program, as Mono's own fallback means to; a program runs as before.</summary>
         private static bool Prefix(ProcessStartInfo __0, ref bool __result)

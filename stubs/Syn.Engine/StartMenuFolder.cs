@@ -3,23 +3,12 @@
 // shortcuts (.lnk) go; every other folder is as before.
 using System;
 using System.IO;
-using System.Reflection;
-using HarmonyLib;
 
 namespace Syn.Engine
 {
     internal static class StartMenuFolder
     {
-        private static bool installed;
-
-        public static void Install()
-        {
-            if (installed || Type.GetType("Mono.Runtime") == null) return;
-            var method = typeof(Environment).GetMethod("GetFolderPath", new[] { typeof(Environment.SpecialFolder), typeof(Environment.SpecialFolderOption) });
-            if (method == null) return;
-            new Harmony("host.start-menu").Patch(method, prefix: new HarmonyMethod(typeof(StartMenuFolder).GetMethod(nameof(Prefix), BindingFlags.NonPublic | BindingFlags.Static)));
-            installed = true;
-        }
+        public static void Install() => RuntimePatch.Prefix(typeof(Environment).GetMethod("GetFolderPath", new[] { typeof(Environment.SpecialFolder), typeof(Environment.SpecialFolderOption) }), typeof(StartMenuFolder));
 
         private static bool Prefix(Environment.SpecialFolder __0, ref string __result)
         {

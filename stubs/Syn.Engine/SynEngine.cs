@@ -16,6 +16,9 @@ namespace Syn.Engine
         /// <summary>The running engine.</summary>
         public static SynEngine Current { get; private set; }
 
+        /// <summary>Whether the gaps of the Mono runtime are patched (once per process).</summary>
+        private static bool runtimePatched;
+
         private readonly List<SynParser> parsers = new List<SynParser>();
         private readonly List<SynData> autoParsers = new List<SynData>();
         private readonly List<SynGear> gears = new List<SynGear>();
@@ -25,11 +28,15 @@ namespace Syn.Engine
         public SynEngine(string settingsDirectory = null)
         {
             Current = this;
-            ShellOpener.Install();
-            ProcessState.Install();
-            UptimeCounter.Install();
-            BatteryStatus.Install();
-            StartMenuFolder.Install();
+            if (!runtimePatched && System.Type.GetType("Mono.Runtime") != null)
+            {
+                runtimePatched = true;
+                ShellOpener.Install();
+                ProcessState.Install();
+                UptimeCounter.Install();
+                BatteryStatus.Install();
+                StartMenuFolder.Install();
+            }
             BaseDirectory = Path.GetDirectoryName(typeof(SynEngine).Assembly.Location);
             SettingsDirectory = settingsDirectory ?? Environment.GetEnvironmentVariable("SYN_SETTINGS");
             if (string.IsNullOrEmpty(SettingsDirectory))

@@ -5,22 +5,14 @@ using System;
 using System.Diagnostics;
 using System.Globalization;
 using System.IO;
-using System.Reflection;
-using HarmonyLib;
 
 namespace Syn.Engine
 {
     internal static class UptimeCounter
     {
-        private static bool installed;
-
         public static void Install()
         {
-            if (installed || Type.GetType("Mono.Runtime") == null || !File.Exists("/proc/uptime")) return;
-            var method = typeof(PerformanceCounter).GetMethod("NextValue", Type.EmptyTypes);
-            if (method == null) return;
-            new Harmony("host.uptime-counter").Patch(method, prefix: new HarmonyMethod(typeof(UptimeCounter).GetMethod(nameof(Prefix), BindingFlags.NonPublic | BindingFlags.Static)));
-            installed = true;
+            if (File.Exists("/proc/uptime")) RuntimePatch.Prefix(typeof(PerformanceCounter).GetMethod("NextValue", Type.EmptyTypes), typeof(UptimeCounter));
         }
 
         private static bool Prefix(PerformanceCounter __instance, ref float __result)
