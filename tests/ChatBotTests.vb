@@ -48,6 +48,7 @@ Public Class ChatBotTests
             UseBot("AIML")
             AddSwatch("^zebra crossing$", "Stripes ahead.")
             Assert.Equal({"Stripes ahead."}, Type("zebra crossing"))
+            Assert.Equal({"Stripes ahead."}, Type("Zebra Crossing"))
             Assert.Contains(Saved().Root.Elements("swatch"), Function(s) s.@pattern = "^zebra crossing$" AndAlso s.@reply = "Stripes ahead.")
             Assert.Equal("", Find(Of TextBox)("PatternTextBox").Text)
         Finally

@@ -21,6 +21,7 @@ Public Class ClassifierTests
         Dim language = items.OfType(Of LanguageData).Single()
         Assert.Equal("French", language.Value)
         Assert.Equal("fr", language.Code)
+        Assert.Equal("ht", Parse("translate it into haitian creole").OfType(Of LanguageData).Single().Code)
         Dim country = items.OfType(Of CountryData).Single()
         Assert.Equal("London", country.Capital)
         Assert.Equal(0.0, country.Offset)

@@ -79,10 +79,11 @@ Public Class ContactsManagerTests
 
     <Fact>
     Public Sub GivesEveryNumberOfAWindowsContact()
-        WithWindowsContacts(New Dictionary(Of String, String()) From {{"Vera Nash", {"555 7101", "555 7102"}}, {"Otto Blank", {}}},
+        WithWindowsContacts(New Dictionary(Of String, String()) From {{"Vera Nash", {"555 7101", "555 7102"}}, {"Otto Blank", {}}, {"Kim (work)", {"555 7103"}}},
             Sub()
                 Assert.Equal({"The number of Vera Nash is 555 7101 and 555 7102."}, Type("what is the number of Vera Nash"))
                 Assert.Equal({"Otto Blank has no phone number."}, Type("what is the number of otto blank"))
+                Assert.Equal({"The number of Kim (work) is 555 7103."}, Type("what is the number of kim (work)"))
             End Sub)
     End Sub
 
@@ -97,6 +98,8 @@ Public Class ContactsManagerTests
         Assert.Contains(Saved().Root.Elements("contact"), Function(e) e.@name = "Nell Ivy" AndAlso e.@number = "555 7201" AndAlso e.@address = "")
         Assert.Contains(Find(Of ListBox)("contactListBox").Items.Cast(Of Object), Function(i) i.ToString() = "Nell Ivy")
         Assert.Equal({"The number of Nell Ivy is 555 7201."}, Type("what is the number of nell ivy"))
+        Assert.Equal({"I could not add the contact."}, Type("the number of nell ivy is 555 7299"))
+        Assert.Single(Saved().Root.Elements("contact"), Function(e) e.@name.ToLower = "nell ivy")
     End Sub
 
     <Fact>

@@ -74,6 +74,7 @@ Public Class EmailTests
         Raise(minimum, "Scroll")
         Assert.Equal(7, maximum.Value)
         Assert.Equal("420", SavedElement("Email", "emailservice").GetAttribute("minimum"))
+        Assert.Equal("420", SavedElement("Email", "emailservice").GetAttribute("maximum"))
         maximum.Value = 20
         Raise(maximum, "Scroll")
         Assert.Equal("1200", SavedElement("Email", "emailservice").GetAttribute("maximum"))

@@ -19,7 +19,8 @@ Public Module Host
                 Environment.SetEnvironmentVariable("PATH", Path.Combine(Path.GetDirectoryName(GetType(SynEngine).Assembly.Location), "opener") & ":" & Environment.GetEnvironmentVariable("PATH"))
                 _engine = New SynEngine(settings)
                 ' Classifier scans the Start Menu when it loads, so the tests' own Start-menu program is put there first.
-                OpenAppTests.AddStartMenuProgram()
+                OpenAppTests.AddStartMenuProgram(OpenAppTests.StartMenuProgram)
+                OpenAppTests.AddStartMenuProgram(OpenAppTests.PlusProgram)
                 _engine.Load()
             End If
             Return _engine

@@ -8,7 +8,7 @@ Imports System.Xml
 ''' </summary>
 Public Class MediaTests
 
-    Private Shared ReadOnly Songs As String = Folder("morning tune.mp3", "evening song.wav", "notes.txt")
+    Private Shared ReadOnly Songs As String = Folder("morning tune.mp3", "evening song (live).wav", "notes.txt")
     Private Shared ReadOnly Videos As String = Folder("holiday clip.mp4", "birthday party.avi")
 
     Private Shared Function Folder(ParamArray names As String()) As String
@@ -79,8 +79,8 @@ Public Class MediaTests
         Assert.Equal({"It is sung by The Larks."}, Host.Type("who sings this song"))
         Assert.Equal({"It is from the album Dawn."}, Host.Type("which album is this song from"))
         ' Without a tag the title is the file's name, and the artist is unknown.
-        Host.Type("play evening song")
-        Assert.Equal({"This song is evening song."}, Host.Type("what song is playing"))
+        Host.Type("play evening song (live)")
+        Assert.Equal({"This song is evening song (live)."}, Host.Type("what song is playing"))
         Assert.Equal({"I don't know who sings this song."}, Host.Type("who sings this song"))
     End Sub
 

@@ -14,6 +14,17 @@ Public Class NewsTests
         Assert.Equal(10, Find(page, "minimumNewsBox").Value)
         Assert.Equal("60", Find(page, "maximumDisasterLabel").Text)
         Assert.Equal("News RSS Link", Find(page, "newsRssLabel").Text)
+        ' A stored feed that is not one of the listed ones still shows its address and the rest.
+        Dim link As Xml.XmlElement = IconOf("News").Plugin.SettingsFile.GetElementsByTagName("newslink").Item(0)
+        Dim stored As String = link.InnerText
+        link.InnerText = "http://example.org/news.rss"
+        Try
+            Dim other As Control = NewPage("News")
+            Assert.Equal("http://example.org/news.rss", Find(other, "Label4").Text)
+            Assert.Equal("News", Find(other, "SpeakComboBox").Text)
+        Finally
+            link.InnerText = stored
+        End Try
     End Sub
 
     <Fact>
@@ -44,6 +55,17 @@ Public Class NewsTests
         Dim news = SavedElement("News", "newslink"), disaster = SavedElement("News", "disasterlink")
         Assert.Equal({"3240", "3240"}, {news.GetAttribute("minimum"), news.GetAttribute("maximum")})
         Assert.Equal({"3480", "3480"}, {disaster.GetAttribute("minimum"), disaster.GetAttribute("maximum")})
+        ' The minimum saves the maximum it pulls along, and the maximum stays at least the minimum.
+        For Each feed In {"News", "Disaster"}
+            Dim minimum As TrackBar = Find(page, "minimum" & feed & "Box"), maximum As TrackBar = Find(page, "maximum" & feed & "Box")
+            Dim savedMaximum = Function() SavedElement("News", If(feed = "News", "newslink", "disasterlink")).GetAttribute("maximum")
+            minimum.Value = 30
+            Raise(minimum, "Scroll")
+            Assert.Equal("1800", savedMaximum())
+            maximum.Value = 10
+            Raise(maximum, "Scroll")
+            Assert.Equal("1800", savedMaximum())
+        Next
     End Sub
 
     <Fact>

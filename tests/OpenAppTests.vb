@@ -115,15 +115,15 @@ Public Class OpenAppTests
         Assert.Equal({"I could not close " & name & ", it is not running"}, Type("close " & name))
     End Sub
 
-    ''' <summary>The name of the tests' own Start-menu program.</summary>
-    Friend Const StartMenuProgram As String = "synstartmenu"
+    ''' <summary>The names of the tests' own Start-menu programs, the second with characters that regular expressions use.</summary>
+    Friend Const StartMenuProgram As String = "synstartmenu", PlusProgram As String = "synstart++"
 
     ''' <summary>
     ''' Puts a shortcut in a subfolder of the Start Menu whose target is a program of the tests' own, a script named
-    ''' synstartmenu.exe in the settings folder that leaves synstartmenu.exe.ran beside itself when it runs.
+    ''' &lt;name&gt;.exe in the settings folder that leaves &lt;name&gt;.exe.ran beside itself when it runs.
     ''' </summary>
-    Friend Shared Sub AddStartMenuProgram()
-        Dim program As String = Path.Combine(Engine.SettingsDirectory, StartMenuProgram & ".exe")
+    Friend Shared Sub AddStartMenuProgram(ByVal name As String)
+        Dim program As String = Path.Combine(Engine.SettingsDirectory, name & ".exe")
         File.WriteAllText(program, "#!/bin/sh" & vbLf & "touch """ & program & ".ran""" & vbLf)
         Process.Start("chmod", "+x " & program).WaitForExit()
         ' A shortcut file: its 0x4C-byte header with HasLinkInfo set, then a LinkInfo whose local base path is the
@@ -139,7 +139,7 @@ Public Class OpenAppTests
         link.AddRange(target)
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu), "Programs", "Tools")
         Directory.CreateDirectory(folder)
-        File.WriteAllBytes(Path.Combine(folder, "Start Menu Probe.lnk"), link.ToArray())
+        File.WriteAllBytes(Path.Combine(folder, name & ".lnk"), link.ToArray())
     End Sub
 
     <Fact>
@@ -149,6 +149,7 @@ Public Class OpenAppTests
         Assert.Equal({"Opening " & StartMenuProgram}, Type("open " & StartMenuProgram))
         WaitUntil(Function() File.Exists(ran))
         Assert.True(File.Exists(ran))
+        Assert.Equal({"Opening " & PlusProgram}, Type("open " & PlusProgram))
     End Sub
 
     <Fact>
@@ -191,6 +192,8 @@ Public Class OpenAppTests
     Public Sub SearchesTheComputer()
         Assert.Equal({"holiday photos"}, Type("search the computer for holiday photos"))
         Assert.Contains("open the Find Files window", DesktopLog())
+        Type("search the computer for photos :(")
+        Assert.DoesNotContain("SearchComputer", File.ReadAllText(SynLogger.LogFilePath))
     End Sub
 
     <Fact>
@@ -269,9 +272,10 @@ Public Class OpenAppTests
 
     <Fact>
     Public Sub PageAddsAndRemovesAWebsite()
-        Dim name As String = AddOnPage("Page Site ", "SiteNameTextBox", "SiteLinkTextBox", "http://example.org/", "addSiteButton_Click")
+        Dim name As String = AddOnPage("C++ Site ", "SiteNameTextBox", "SiteLinkTextBox", "http://example.org/", "addSiteButton_Click")
         Assert.Contains(name, SavedNames("site"))
         Assert.Contains("open " & name, Engine.SpeechRecognizer.Choices)
+        Assert.Equal({"Opening " & name}, Type("open " & name))
 
         RemoveOnPage("SiteContainer", name, "removeWebsiteButton_Click")
         Assert.DoesNotContain(name, SavedNames("site"))

@@ -242,6 +242,8 @@ Public Class SystemsTests
             Assert.Equal("Typed.", Type("type hello there").Single())
             Application.DoEvents()
             Assert.Equal("hello there", form.Controls(0).Text)
+            ' A character that SendKeys reads as a command, such as an unmatched parenthesis, is sent as a character.
+            Assert.Equal("Typed.", Type("type I am sad :(").Single())
         End Using
     End Sub
 
@@ -412,6 +414,12 @@ Public Class SystemsTests
                 said.AddRange(RunServices())
             Next
             Assert.Single(said, Function(m) m = "sir, the battery is low, 1 hour and 30 minutes left. Please plug in the power cord.")
+            ' Once charged, the battery is warned of again the next time it runs low.
+            File.WriteAllText(Path.Combine(battery, "capacity"), "80" & vbLf)
+            said.AddRange(RunServices())
+            File.WriteAllText(Path.Combine(battery, "capacity"), "20" & vbLf)
+            said.AddRange(RunServices())
+            Assert.Equal(2, said.Where(Function(m) m.StartsWith("sir, the battery is low")).Count())
         Finally
             Environment.SetEnvironmentVariable("SYN_POWER_SUPPLY", Nothing)
         End Try

@@ -28,7 +28,7 @@ Public Class WebExplorerControlTests
         Dim box As ComboBox = window.Controls.Find("navigationComboBox", True)(0)
         Assert.True(box.Visible)
         Assert.Equal({"Home", "News"}, box.Items.Cast(Of String)())
-        ' The timer ticks each second; the window closes on the tick after CloseTime seconds.
+        ' The timer ticks each second; the window closes on the tick at CloseTime seconds.
         Dim until As Date = Date.Now.AddSeconds(10)
         While Not window.IsDisposed AndAlso Date.Now < until
             Application.DoEvents()

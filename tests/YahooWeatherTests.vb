@@ -127,6 +127,7 @@ Public Class YahooWeatherTests
         Scroll(Find(Of TrackBar)("minimumBox"), 5)
         Assert.Equal("300", Saved().Element("interval").@minimum)
         Assert.Equal(5, Find(Of TrackBar)("maximumBox").Value)
+        Assert.Equal("300", Saved().Element("interval").@maximum)
         Scroll(Find(Of TrackBar)("maximumBox"), 12)
         Assert.Equal("720", Saved().Element("interval").@maximum)
         Assert.Equal("12", Find(Of Label)("maximumLabel").Text)

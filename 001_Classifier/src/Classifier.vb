@@ -90,9 +90,9 @@ Public Class Classifier : Inherits SynPlugin
 
         ''' <summary>
         ''' Display name maps to language code. Add throws on a repeated name, so each name appears
-        ''' once.
+        ''' once. Names are looked up whatever their case.
         ''' </summary>
-        Private Languages As New Dictionary(Of String, String)
+        Private Languages As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
 #End Region
 
@@ -175,9 +175,8 @@ Public Class Classifier : Inherits SynPlugin
                 Dim Matches As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, SynText.Patterns.Languages)
                 For Index = 0 To Matches.Count - 1
                     Dim Data As New LanguageData
-                    ' The looked-up key must match the dictionary's casing exactly. A name with no
-                    ' key throws KeyNotFoundException, and the outer Catch then drops the
-                    ' remaining matches of this message.
+                    ' The key is looked up whatever its casing, so "haitian creole" finds "Haitian
+                    ' Creole".
                     Data.Value = SynText.UppercaseFirstLetter(Matches(Index).Value)
                     Data.Code = Languages(Data.Value)
                     caller.Context.AddData(Data, Matches(Index))
@@ -223,10 +222,10 @@ Public Class Classifier : Inherits SynPlugin
                 For Each File As FileInfo In Classifier.Files
                     ' Only shortcuts whose targets are executables are offered as program names.
                     If File.Name <> "" And File.Name.ToLower.EndsWith(".exe") = True Then
-                        ' The target name without extension is matched as a whole word, so
-                        ' "notepad.exe" matches "open Notepad" but not "notepads". Only the first
-                        ' occurrence is attached.
-                        Matches = SynHelper.GetMatches(caller.Message.ToLower, "\b(" & Path.GetFileNameWithoutExtension(File.FullName).ToLower & ")\b")
+                        ' The target name without extension is matched literally as a whole word, so
+                        ' "notepad.exe" matches "open Notepad" but not "notepads", and "notepad++.exe"
+                        ' matches "open notepad++". Only the first occurrence is attached.
+                        Matches = SynHelper.GetMatches(caller.Message.ToLower, "(?<!\w)(" & Regex.Escape(Path.GetFileNameWithoutExtension(File.FullName).ToLower) & ")(?!\w)")
                         If Matches.Count > 0 Then
                             Dim Data As New FileData
                             Data.FilePath = File.FullName

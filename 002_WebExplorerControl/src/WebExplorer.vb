@@ -302,6 +302,8 @@ Public Class WebExplorer
     Private Sub WebExplorer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             WebExplorerList.Remove(Me)
+            ' The auto-close timer stops with the window.
+            If Timer1 IsNot Nothing Then Timer1.Dispose()
         Catch ex As Exception
             SynLogger.Log(Me, "WebExplorer_FormClosing", ex)
         End Try
@@ -312,14 +314,14 @@ Public Class WebExplorer
             Me.Invoke(New Action(Sub() Timer1_Tick(sender, e)))
         Else
             Try
-                ' With CloseTime 5, the counter is 0 on the first tick, which comes one second in.
-                ' It reaches 5 on the tick at six seconds, and the form closes then. A negative
+                ' With CloseTime 5, the counter is 1 on the first tick, which comes one second in.
+                ' It reaches 5 on the tick at five seconds, and the form closes then. A negative
                 ' CloseTime never matches, so the form stays open.
                 If Not CloseTime = 0 Then
+                    AutoCloseTick += 1
                     If AutoCloseTick = CloseTime Then
                         Me.Close()
                     End If
-                    AutoCloseTick += 1
                 End If
 
             Catch ex As Exception

@@ -72,10 +72,14 @@ Public Class ContactMetroPage
         End Try
     End Sub
 
-    Public Sub AddContact(name As String, number As String, address As String)
+    ''' <summary>
+    ''' True when the contact was stored.
+    ''' </summary>
+    Public Function AddContact(name As String, number As String, address As String) As Boolean
         Try
-            ' Name and number are required; the address may be empty.
-            If (name <> "") And (number <> "") Then
+            ' Name and number are required; the address may be empty. A name that a contact
+            ' already has, whatever its case, is not stored again.
+            If (name <> "") And (number <> "") And Not ContactsManager.GetContacts().Exists(Function(c) c.Name.ToLower = name.ToLower) Then
 
                 Dim theContact As XmlElement = myOwner.SettingsFile.CreateElement("contact")
                 theContact.SetAttribute("name", name)
@@ -90,12 +94,13 @@ Public Class ContactMetroPage
                 nameTextBox.Clear()
                 phoneNumberTextBox.Clear()
                 addressTextBox.Clear()
-
+                Return True
             End If
         Catch ex As Exception
             SynLogger.Log(Me, "AddContact", ex)
         End Try
-    End Sub
+        Return False
+    End Function
     Private Sub addButton_Click(sender As Object, e As EventArgs) Handles addButton.Click
         AddContact(nameTextBox.Text, phoneNumberTextBox.Text, addressTextBox.Text)
     End Sub

@@ -149,9 +149,10 @@ Public Class ContactsManager
             Try
                 For Each Apointment As ContactItem In GetContacts()
                     Dim Count As Integer = 0
-                    ' Adds one ContactTerm for every occurrence of every contact's lowercased name
-                    ' as a whole word.
-                    Dim match As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "\b(" & Apointment.Name.ToLower & ")\b")
+                    ' Adds one ContactTerm for every occurrence of every contact's lowercased name,
+                    ' taken literally, as a whole word. A contact without a name is skipped.
+                    If Apointment.Name = "" Then Continue For
+                    Dim match As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(Apointment.Name.ToLower) & ")(?!\w)")
 
                     For Count = 0 To match.Count - 1
                         Dim newNumberTerm As New ContactTerm
@@ -256,9 +257,12 @@ Public Class ContactsManager
                 Dim Number As String = SynText.TextAfterPattern(cmd.Data.Caller.Message, isPattern2)
 
                 ' The new contact goes through the settings page, so myPage must already exist
-                ' from Initialize.
-                myPage.AddContact(Name, Number, "")
-                cmd.Data.Caller.Respond("ContactsManager", "AddNumber:added")
+                ' from Initialize. The user is told when it was not stored.
+                If myPage.AddContact(Name, Number, "") Then
+                    cmd.Data.Caller.Respond("ContactsManager", "AddNumber:added")
+                Else
+                    cmd.Data.Caller.Respond("ContactsManager", "AddNumber:notAdded")
+                End If
 
             Catch ex As Exception
                 SynLogger.Log(Me, "AddNumber", ex)

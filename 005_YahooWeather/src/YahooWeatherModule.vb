@@ -100,6 +100,8 @@ Public Module YahooWeatherModule
     End Function
 
     Private Sub todayTomorrow(ByVal nodes As XmlNodeList, ByRef resp As YahooResponse)
+        ' Each call starts at today, even when the last one ended early on a bad node.
+        count = 0
         For Each nd As XmlNode In nodes
             ' The first node fills today. Every later node overwrites tomorrow, so with more than
             ' two forecasts the last one wins.

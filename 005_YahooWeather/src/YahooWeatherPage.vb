@@ -101,8 +101,10 @@ Public Class YahooWeatherPage
 
                 'Update the XML settings
                 Dim myinterval As XmlElement = myOwner.SettingsFile.GetElementsByTagName("interval").Item(0)
-                ' Stored as the slider value times 60, e.g. 5 becomes "300".
+                ' Stored as the slider value times 60, e.g. 5 becomes "300". The maximum it
+                ' pulled along is stored too.
                 myinterval.SetAttribute("minimum", (minimumBox.Value * 60).ToString)
+                myinterval.SetAttribute("maximum", (maximumBox.Value * 60).ToString)
 
                 myOwner.SaveSettings()
             End If
@@ -114,6 +116,8 @@ Public Class YahooWeatherPage
     Private Sub maximumBox_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles maximumBox.Scroll
         Try
             If myOwner.IsReady Then
+                ' The maximum stays at least the minimum.
+                If maximumBox.Value < minimumBox.Value Then maximumBox.Value = minimumBox.Value
                 maximumLabel.Text = maximumBox.Value.ToString
 
                 'Update the XML settings

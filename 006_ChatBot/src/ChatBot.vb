@@ -207,7 +207,7 @@ Public Class ChatBot
             If SettingsFile.GetElementsByTagName("bot").Item(0).InnerText.ToLower <> "none" Then
                 ' Check for a match in the swatch
                 For Each aSwatch As Swatch In SwatchList
-                    If Regex.Match(e.Message, aSwatch.Pattern.ToLower).Success Then
+                    If Regex.Match(e.Message, aSwatch.Pattern, RegexOptions.IgnoreCase).Success Then
                         Engine.CurrentCaller.Respond(aSwatch.Reply)
                         Exit Sub
                     End If

@@ -17,7 +17,7 @@ Public Class VerbotBot
                 ' Parse the reply's output text for embedded output commands.
                 parseEmbeddedOutputCommands(reply.AgentText)
                 ' Run the reply's output command (if it has one).
-                runProgram(reply.Cmd)
+                If reply.Cmd <> "" Then runProgram(reply.Cmd)
             Else
                 GetReply = "No reply found."
             End If
@@ -104,12 +104,13 @@ Public Class VerbotBot
     Private Sub runProgram(ByVal command As String)
         Try
             Dim cmdList As String() = splitOnFirstUnquotedSpace(command)
-            Dim theProcess As New Process
-            theProcess.StartInfo.FileName = cmdList(0).Trim
-            theProcess.StartInfo.Arguments = cmdList(1)
-            theProcess.StartInfo.CreateNoWindow = True
-            theProcess.StartInfo.UseShellExecute = True
-            theProcess.Start()
+            Using theProcess As New Process
+                theProcess.StartInfo.FileName = cmdList(0).Trim
+                theProcess.StartInfo.Arguments = cmdList(1)
+                theProcess.StartInfo.CreateNoWindow = True
+                theProcess.StartInfo.UseShellExecute = True
+                theProcess.Start()
+            End Using
         Catch ex As Exception
             SynLogger.Log(Me, "runProgram", ex)
         End Try

@@ -107,14 +107,15 @@ Public Class EmailMetroPage
     Private Sub minimumEmailBox_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles minimumEmailBox.Scroll
         Try
             If myOwner.IsReady Then
-                ' Moving the minimum drags the maximum bar to the same value. Only the minimum
-                ' attribute is written here.
+                ' Moving the minimum drags the maximum bar to the same value, and both are
+                ' written here.
                 maximumEmailBox.Value = minimumEmailBox.Value
                 minimumEmailLabel.Text = minimumEmailBox.Value.ToString()
                 maximumEmailLabel.Text = maximumEmailBox.Value.ToString()
                 Dim emailElement As Xml.XmlElement = myOwner.SettingsFile.GetElementsByTagName("emailservice").Item(0)
                 ' The value is stored in seconds, so 5 minutes is written as "300".
                 emailElement.SetAttribute("minimum", (minimumEmailBox.Value * 60).ToString())
+                emailElement.SetAttribute("maximum", (maximumEmailBox.Value * 60).ToString())
                 myOwner.SaveSettings()
             End If
         Catch ex As Exception
@@ -126,6 +127,8 @@ Public Class EmailMetroPage
         Try
             If myOwner.IsReady Then
                 Dim emailElement As Xml.XmlElement = myOwner.SettingsFile.GetElementsByTagName("emailservice").Item(0)
+                ' The maximum stays at least the minimum.
+                If maximumEmailBox.Value < minimumEmailBox.Value Then maximumEmailBox.Value = minimumEmailBox.Value
                 emailElement.SetAttribute("maximum", (maximumEmailBox.Value * 60).ToString())
                 maximumEmailLabel.Text = maximumEmailBox.Value.ToString()
                 myOwner.SaveSettings()

@@ -36,10 +36,11 @@ Public Class ImageExplorer
                 picBox.BorderStyle = BorderStyle.FixedSingle
 
                 Dim bmp As New Bitmap(picBox.Image)
-                Dim g As Graphics = Graphics.FromImage(picBox.Image)
-                ' The number is drawn onto the item's own thumbnail, 40 px in from the
-                ' bottom-right corner. For a 120x90 thumbnail it is drawn at (80, 50).
-                g.DrawString(indexCount.ToString, New Font("Tahoma", 20), System.Drawing.Brushes.Red, picBox.Image.Width - 40, picBox.Image.Height - 40)
+                Using g As Graphics = Graphics.FromImage(picBox.Image), numberFont As New Font("Tahoma", 20)
+                    ' The number is drawn onto the item's own thumbnail, 40 px in from the
+                    ' bottom-right corner. For a 120x90 thumbnail it is drawn at (80, 50).
+                    g.DrawString(indexCount.ToString, numberFont, System.Drawing.Brushes.Red, picBox.Image.Width - 40, picBox.Image.Height - 40)
+                End Using
 
                 Me.FlowLayoutPanel1.Controls.Add(picBox)
             Next
@@ -68,9 +69,10 @@ Public Class ImageExplorer
             ' opened.
             Dim item As ImageExplorerItem = Me.ImageExplorerItemList(index - 1)
             If item.UrlType = ImageExplorerItem.Type.Image Then
-                Dim bmp As New Bitmap(Syn.Utility.SynFunctionUtility.GetImageFromURL(item.ImageUrl))
-                Dim tempPath As String = IO.Path.GetTempFileName().Replace(".tmp", ".jpg")
-                bmp.Save(tempPath, Imaging.ImageFormat.Jpeg)
+                Dim tempPath As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.ChangeExtension(IO.Path.GetRandomFileName(), ".jpg"))
+                Using downloaded As Image = Syn.Utility.SynFunctionUtility.GetImageFromURL(item.ImageUrl), bmp As New Bitmap(downloaded)
+                    bmp.Save(tempPath, Imaging.ImageFormat.Jpeg)
+                End Using
                 ImageExplorer.tempFile = tempPath
                 ' Process.Start hands the file to the default program for .jpg.
                 Process.Start(tempPath)

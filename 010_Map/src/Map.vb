@@ -67,6 +67,7 @@ Public Class Map : Inherits SynPlugin
         Public Sub New()
 
             Data.LoadPatterns(SynPlugin.GetPlugin("Map"))
+            Data.ChildOf(Of GmapSearchTerm)()
 
         End Sub
 

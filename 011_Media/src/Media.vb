@@ -62,9 +62,9 @@ Public Class Media
         Public Overrides Sub Parse(caller As SynCaller)
             Try
                 For Each key In SongList.Keys.ToList
-                    ' The lower-case file name becomes part of the regular expression after "play
-                    ' ". Each match adds one SongTerm carrying the full path.
-                    Dim matches As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "\b(play " + SongList.Item(key) + ")\b")
+                    ' The lower-case file name, taken literally, becomes part of the regular
+                    ' expression after "play ". Each match adds one SongTerm carrying the full path.
+                    Dim matches As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "\b(play " + Regex.Escape(SongList.Item(key)) + ")(?!\w)")
                     Dim i As Integer = 0
                     For i = 0 To matches.Count - 1
                         Dim term As SongTerm = New SongTerm()
@@ -87,7 +87,7 @@ Public Class Media
         Public Overrides Sub Parse(caller As SynCaller)
             Try
                 For Each key In VideoList.Keys.ToList
-                    Dim matches As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "\b(play " + VideoList.Item(key) + ")\b")
+                    Dim matches As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "\b(play " + Regex.Escape(VideoList.Item(key)) + ")(?!\w)")
                     Dim i As Integer = 0
                     For i = 0 To matches.Count - 1
                         Dim term As VideoTerm = New VideoTerm()
@@ -963,7 +963,7 @@ Public Class Media
                 ElseIf Media.MediaForm IsNot Nothing Then
                     Dim _text As String = ""
                     Try
-                        _text = Media.MediaPlayer.currentMedia.getItemInfo("AlbumID")
+                        _text = Media.MediaPlayer.currentMedia.getItemInfo("WM/AlbumTitle")
                     Catch ex As Exception
 
                     End Try

@@ -104,13 +104,14 @@ Public Class MediaPage
 
     Private Sub selectSongFolderButton_Click(sender As Object, e As EventArgs) Handles selectSongFolderButton.Click
         Try
-            Dim pathSelecter As New FolderBrowserDialog
-            If pathSelecter.ShowDialog = DialogResult.OK Then
-                songFolderTextBox.Text = pathSelecter.SelectedPath
-                myOwner.SettingsFile.GetElementsByTagName("songpath").Item(0).InnerText = pathSelecter.SelectedPath
-                myOwner.SaveSettings()
-                myOwner.Engine.MainCaller.Respond(SynText.Generate(myOwner, "selectSongFolderButton:click"))
-            End If
+            Using pathSelecter As New FolderBrowserDialog
+                If pathSelecter.ShowDialog = DialogResult.OK Then
+                    songFolderTextBox.Text = pathSelecter.SelectedPath
+                    myOwner.SettingsFile.GetElementsByTagName("songpath").Item(0).InnerText = pathSelecter.SelectedPath
+                    myOwner.SaveSettings()
+                    myOwner.Engine.MainCaller.Respond(SynText.Generate(myOwner, "selectSongFolderButton:click"))
+                End If
+            End Using
             ' This refresh runs even when the dialog is cancelled, so the list is rebuilt from the
             ' path already stored.
             myOwner.RefreshSongList()
@@ -121,13 +122,14 @@ Public Class MediaPage
 
     Private Sub selectVideoFolderButton_Click(sender As Object, e As EventArgs) Handles selectVideoFolderButton.Click
         Try
-            Dim pathSelecter As New FolderBrowserDialog
-            If pathSelecter.ShowDialog = DialogResult.OK Then
-                videoFolderTextBox.Text = pathSelecter.SelectedPath
-                myOwner.SettingsFile.GetElementsByTagName("videopath").Item(0).InnerText = pathSelecter.SelectedPath
-                myOwner.SaveSettings()
-                myOwner.Engine.MainCaller.Respond(SynText.Generate(myOwner, "selectVideoFolderButton:click"))
-            End If
+            Using pathSelecter As New FolderBrowserDialog
+                If pathSelecter.ShowDialog = DialogResult.OK Then
+                    videoFolderTextBox.Text = pathSelecter.SelectedPath
+                    myOwner.SettingsFile.GetElementsByTagName("videopath").Item(0).InnerText = pathSelecter.SelectedPath
+                    myOwner.SaveSettings()
+                    myOwner.Engine.MainCaller.Respond(SynText.Generate(myOwner, "selectVideoFolderButton:click"))
+                End If
+            End Using
             ' As with songs, this runs even when the dialog is cancelled.
             myOwner.RefreshVideoList()
         Catch ex As Exception

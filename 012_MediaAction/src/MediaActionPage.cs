@@ -95,9 +95,9 @@ namespace MediaAction
                     myOwner.SaveSettings();
                 }
             }
-            catch
+            catch (Exception ex)
             {
-
+                SynLogger.Log(this, "waitTimeBox_Scroll", ex);
             }
         }
 

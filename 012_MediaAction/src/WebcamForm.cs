@@ -288,6 +288,7 @@ namespace MediaAction
 
                 // Process a new video frame
                 var faces = detector.ProcessFrame(sc_img);
+                sc_img.Dispose();
 
                 if (faces.Length > 0)
                 {
@@ -315,12 +316,12 @@ namespace MediaAction
 
                     RectanglesMarker markerColorful = new RectanglesMarker(new Rectangle[] { r, trackingObject.Rectangle });
 
-                    // This maps the tracked face's horizontal centre to a 0..1 value: 0 at the
-                    // middle of the width and 1 at either edge. With a width of 575, cx = 100
-                    // gives 475/575 ≈ 0.826, then 1 - 0.826 = 0.174, then ×2 = 0.348, then |1 -
-                    // 0.348| = 0.652. cx = 287.5 gives 0.
-                    double x = this.videoPlayer.Width - (trackingObject.Center.X);
-                    double ratio = x / this.videoPlayer.Width;
+                    // This maps the tracked face's horizontal centre, in frame pixels, to a 0..1
+                    // value: 0 at the middle of the frame's width and 1 at either edge. With a
+                    // 320-pixel frame, cx = 80 gives 240/320 = 0.75, then 1 - 0.75 = 0.25, then
+                    // ×2 = 0.5, then |1 - 0.5| = 0.5. cx = 160 gives 0.
+                    double x = image.Width - (trackingObject.Center.X);
+                    double ratio = x / image.Width;
 
                     ratio = 1 - ratio;
 
@@ -353,6 +354,7 @@ namespace MediaAction
                 {
                     detecting = true;
                 }
+                imgIn.Dispose();
             }
         }
 

@@ -39,10 +39,9 @@ Public Class NewsPage
                 newsComboBox.Items.Add(tempLink)
             Next
 
-            ' Throws KeyNotFoundException when the saved link is not one of the listed feeds. The
-            ' catch then skips everything below, so Speak, the disaster link, the intervals and
-            ' the localized labels all stay unset.
-            newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newlinks(tempStr))
+            ' A saved link that is not one of the listed feeds selects no feed; the rest is still
+            ' loaded.
+            If newlinks.ContainsKey(tempStr) Then newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newlinks(tempStr))
             ' Label4 shows the raw feed URL and not the display name.
             Label4.Text = tempStr
 
@@ -89,14 +88,14 @@ Public Class NewsPage
             ' The file is written only once the owner reports IsReady.
             If (myOwner.IsReady) Then
                 ' Moving the minimum sets the maximum to the same value, even when the maximum was
-                ' higher. Only the minimum attribute is written here, so the new maximum reaches
-                ' the file only when its own trackbar is scrolled.
+                ' higher. Both attributes are written here.
                 maximumNewsBox.Value = minimumNewsBox.Value
                 minimumNewsLabel.Text = minimumNewsBox.Value.ToString
                 maximumNewsLabel.Text = maximumNewsBox.Value.ToString
                 Dim newsElement As XmlElement = myOwner.SettingsFile.GetElementsByTagName("newslink").Item(0)
                 ' Minutes are saved back as seconds, so 5 becomes "300".
                 newsElement.SetAttribute("minimum", (minimumNewsBox.Value * 60).ToString)
+                newsElement.SetAttribute("maximum", (maximumNewsBox.Value * 60).ToString)
                 myOwner.SaveSettings()
             End If
         Catch ex As Exception
@@ -112,6 +111,7 @@ Public Class NewsPage
                 maximumDisasterLabel.Text = maximumDisasterBox.Value.ToString
                 Dim disasterElement As XmlElement = myOwner.SettingsFile.GetElementsByTagName("disasterlink").Item(0)
                 disasterElement.SetAttribute("minimum", (minimumDisasterBox.Value * 60).ToString)
+                disasterElement.SetAttribute("maximum", (maximumDisasterBox.Value * 60).ToString)
                 myOwner.SaveSettings()
             End If
         Catch ex As Exception
@@ -165,7 +165,8 @@ Public Class NewsPage
         Try
             If (myOwner.IsReady) Then
                 Dim newsElement As XmlElement = myOwner.SettingsFile.GetElementsByTagName("newslink").Item(0)
-                ' The maximum is saved without any check against the minimum.
+                ' The maximum stays at least the minimum.
+                If maximumNewsBox.Value < minimumNewsBox.Value Then maximumNewsBox.Value = minimumNewsBox.Value
                 newsElement.SetAttribute("maximum", (maximumNewsBox.Value * 60).ToString)
                 maximumNewsLabel.Text = maximumNewsBox.Value.ToString
                 myOwner.SaveSettings()
@@ -179,6 +180,7 @@ Public Class NewsPage
         Try
             If (myOwner.IsReady) Then
                 Dim disasterElement As XmlElement = myOwner.SettingsFile.GetElementsByTagName("disasterlink").Item(0)
+                If maximumDisasterBox.Value < minimumDisasterBox.Value Then maximumDisasterBox.Value = minimumDisasterBox.Value
                 disasterElement.SetAttribute("maximum", (maximumDisasterBox.Value * 60).ToString)
                 maximumDisasterLabel.Text = maximumDisasterBox.Value.ToString
                 myOwner.SaveSettings()

@@ -486,10 +486,11 @@ Public Class OpenApp
                 cmd.Data.Caller.Respond("" & query)
                 ' This opens the shell's Find window. The pause gives the window time to take
                 ' focus before SendKeys types the query. With a shorter wait the keys can go to
-                ' another window.
+                ' another window. SendKeys' special characters are braced, so they are typed as
+                ' they are.
                 Dim shell As Object = CreateObject("Shell.Application").FindFiles()
                 Threading.Thread.Sleep(1000)
-                SendKeys.SendWait(query)
+                SendKeys.SendWait(Regex.Replace(query, "[+^%~(){}\[\]]", "{$0}"))
             Catch ex As Exception
                 SynLogger.Log(Me, "SearchComputer", ex)
             End Try

@@ -16,9 +16,9 @@ Public Class OpenAppPage
     ''' here and in every handler.
     ''' </summary>
     Public Sub New(ByVal owner As OpenApp)
-        ' The inner Try covers both the Classifier lookup and the four settings loops. If GetFiles
-        ' fails, the site, app, folder and search lists also stay empty. The label texts below are
-        ' set after that Try, so they are still applied in that case.
+        ' The Classifier lookup has its own Try, so if GetFiles fails the site, app, folder and
+        ' search lists are still filled. The label texts below are set after the inner Try, so
+        ' they are still applied when the settings loops fail.
         Try
             ' This call is required by the designer.
             myOwner = owner
@@ -31,19 +31,23 @@ Public Class OpenAppPage
                 ' Declare a list which contains a number off file information, whether they are applications, websites or folders
                 Dim Infos As List(Of FileInfo) = Nothing
 
-                ' Retreive this files from the Classifier
-                Infos = SynPlugin.GetPlugin("Classifier").Evaluate("GetFiles")
+                Try
+                    ' Retreive this files from the Classifier
+                    Infos = SynPlugin.GetPlugin("Classifier").Evaluate("GetFiles")
 
-                ' Check if files are retreived
-                If Infos IsNot Nothing Then
+                    ' Check if files are retreived
+                    If Infos IsNot Nothing Then
 
-                    ' Loop through all files
-                    For Each info As FileInfo In Infos
-                        ' Add the application to the list of known applications
-                        Me.knownApplicationListBox.AddItem(info.Name)
-                    Next
-                    ' End of Files
-                End If
+                        ' Loop through all files
+                        For Each info As FileInfo In Infos
+                            ' Add the application to the list of known applications
+                            Me.knownApplicationListBox.AddItem(info.Name)
+                        Next
+                        ' End of Files
+                    End If
+                Catch ex As Exception
+                    SynLogger.Log(Me, "Constructor", ex)
+                End Try
 
 
                 ' This part of the sub will simply fill all the settings tabs with information available
@@ -73,7 +77,7 @@ Public Class OpenAppPage
                 ' End of applying settings
 
             Catch ex As Exception
-                ' Ignore this error
+                SynLogger.Log(Me, "Constructor", ex)
             End Try
 
             ' Set necessary text
@@ -119,15 +123,16 @@ Public Class OpenAppPage
     ''' </summary>
     Private Sub programBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles programBrowseButton.Click
         Try
-            ' Declare a new openfiledialogue
-            Dim fileDialogue As New OpenFileDialog
+            ' Declare a new openfiledialogue, released when it closes
+            Using fileDialogue As New OpenFileDialog
 
-            ' Show the dialogue
-            If fileDialogue.ShowDialog = DialogResult.OK Then
+                ' Show the dialogue
+                If fileDialogue.ShowDialog = DialogResult.OK Then
 
-                ' Set the location of the application to the selected application
-                AppLinkTextBox.Text = fileDialogue.FileName
-            End If
+                    ' Set the location of the application to the selected application
+                    AppLinkTextBox.Text = fileDialogue.FileName
+                End If
+            End Using
         Catch ex As Exception
             SynLogger.Log(Me, "programBrowseButton_Click", ex)
         End Try
@@ -148,9 +153,9 @@ Public Class OpenAppPage
                 Dim webElement As XmlElement = myOwner.SettingsFile.CreateElement("app")
                 webElement.SetAttribute("name", AppNameTextBox.Text)
                 webElement.SetAttribute("link", AppLinkTextBox.Text)
-                ' The pattern is the lowercased name between word boundaries, so the name
-                ' "Notepad" gives "\b(notepad)\b".
-                webElement.SetAttribute("pattern", "\b(" & AppNameTextBox.Text.ToLower & ")\b")
+                ' The pattern is the lowercased name, taken literally, as a whole word, so the
+                ' name "Notepad" gives "(?<!\w)(notepad)(?!\w)" and "C++" gives "(?<!\w)(c\+\+)(?!\w)".
+                webElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(AppNameTextBox.Text.ToLower) & ")(?!\w)")
 
                 ' Append this item to the document
                 myOwner.SettingsFile.DocumentElement.AppendChild(webElement)
@@ -251,8 +256,8 @@ Public Class OpenAppPage
                 ' Sites and search engines store their address under "url", while apps and folders
                 ' use "link".
                 webElement.SetAttribute("url", SiteLinkTextBox.Text)
-                ' A site name "My Blog" gives "\b(my blog)\b".
-                webElement.SetAttribute("pattern", "\b(" & SiteNameTextBox.Text.ToLower & ")\b")
+                ' A site name "My Blog" gives "(?<!\w)(my\ blog)(?!\w)".
+                webElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(SiteNameTextBox.Text.ToLower) & ")(?!\w)")
 
                 ' Append this item to the document
                 myOwner.SettingsFile.DocumentElement.AppendChild(webElement)
@@ -310,15 +315,16 @@ Public Class OpenAppPage
     ''' </summary>
     Private Sub browseFolderButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles browseFolderButton.Click
         Try
-            ' Declare a new folder browser dialogue
-            Dim fileDialogue As New FolderBrowserDialog
+            ' Declare a new folder browser dialogue, released when it closes
+            Using fileDialogue As New FolderBrowserDialog
 
-            ' Show the dialogue
-            If fileDialogue.ShowDialog = DialogResult.OK Then
+                ' Show the dialogue
+                If fileDialogue.ShowDialog = DialogResult.OK Then
 
-                ' Set the path of the folder to the selected folder
-                FolderPathTextBox.Text = fileDialogue.SelectedPath
-            End If
+                    ' Set the path of the folder to the selected folder
+                    FolderPathTextBox.Text = fileDialogue.SelectedPath
+                End If
+            End Using
         Catch ex As Exception
             SynLogger.Log(Me, "browseFolderButton_Click", ex)
         End Try
@@ -333,8 +339,8 @@ Public Class OpenAppPage
                 Dim webElement As XmlElement = myOwner.SettingsFile.CreateElement("folder")
                 webElement.SetAttribute("name", FolderNameTextBox.Text)
                 webElement.SetAttribute("link", FolderPathTextBox.Text)
-                ' The folder pattern is built the same way, so "Music" gives "\b(music)\b".
-                webElement.SetAttribute("pattern", "\b(" & FolderNameTextBox.Text.ToLower & ")\b")
+                ' The folder pattern is built the same way, so "Music" gives "(?<!\w)(music)(?!\w)".
+                webElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(FolderNameTextBox.Text.ToLower) & ")(?!\w)")
 
                 ' Append this item to the document
                 myOwner.SettingsFile.DocumentElement.AppendChild(webElement)
@@ -399,10 +405,10 @@ Public Class OpenAppPage
                 Dim webElement As XmlElement = myOwner.SettingsFile.CreateElement("search")
                 webElement.SetAttribute("name", SearchNameBox.Text)
                 webElement.SetAttribute("url", SearchLinkBox.Text)
-                ' A name "Google" gives "\b(search google for )\b". The closing \b follows a
-                ' space, so the pattern only matches where a word character comes right after "for
-                ' ", that is, when a search term follows.
-                webElement.SetAttribute("pattern", "\b(search " & SearchNameBox.Text.ToLower & " for )\b")
+                ' A name "Google" gives "\b(search google for )\b", the name taken literally. The
+                ' closing \b follows a space, so the pattern only matches where a word character
+                ' comes right after "for ", that is, when a search term follows.
+                webElement.SetAttribute("pattern", "\b(search " & Regex.Escape(SearchNameBox.Text.ToLower) & " for )\b")
 
                 ' Append this item to the document
                 myOwner.SettingsFile.DocumentElement.AppendChild(webElement)

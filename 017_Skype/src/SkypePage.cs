@@ -57,10 +57,10 @@ namespace Skype
                 // Gets contact elements wherever its child.
                 foreach (XmlNode contact in myOwner.SettingsFile.GetElementsByTagName("contact"))
                 {
-                    // Contacts are matched by name only, so when two contacts share a name the
-                    // first one in the file is removed. With nothing selected, SelectedItem is
-                    // null and the error is only logged.
-                    if (contact.Attributes["name"].InnerText == contactListBox.SelectedItem.Text)
+                    // Contacts are matched by name and ID, so when two contacts share a name the
+                    // selected one is removed. With nothing selected, SelectedItem is null and the
+                    // error is only logged.
+                    if (contact.Attributes["name"].InnerText == contactListBox.SelectedItem.Text && contact.Attributes["id"].InnerText == contactListBox.SelectedItem.Value)
                     {
                         // RemoveChild is called on the document element, so contacts must be its
                         // direct children.

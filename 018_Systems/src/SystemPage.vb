@@ -14,9 +14,8 @@ Public Partial Class SystemPage
             InitializeComponent()
 
             myOwner = owner
-            ' This inner Try silently skips a settings file missing a folder element, so the
-            ' labels below still get their text. Reminders load first, so they still appear if
-            ' a folder element is absent.
+            ' A missing folder element leaves its text box empty, and the other one is still
+            ' filled. Reminders load first, and the labels below still get their text.
             Try
                 With myOwner.SettingsFile
                     For Each element As Xml.XmlElement In .GetElementsByTagName("agenda")
@@ -24,8 +23,8 @@ Public Partial Class SystemPage
                         ' reminders with the same text appear once.
                         AddItem(element.GetAttribute("time") & "::" & element.InnerText, element.InnerText)
                     Next
-                    TextBox1.Text = .GetElementsByTagName("screenshotfolder").Item(0).InnerText
-                    TextBox2.Text = .GetElementsByTagName("wallpaperfolder").Item(0).InnerText
+                    TextBox1.Text = .GetElementsByTagName("screenshotfolder").Item(0)?.InnerText
+                    TextBox2.Text = .GetElementsByTagName("wallpaperfolder").Item(0)?.InnerText
                 End With
             Catch ex As Exception
 

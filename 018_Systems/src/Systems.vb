@@ -466,8 +466,9 @@ Public Class Systems : Inherits SynPlugin
         Try
             ' BatteryLifePercent runs from 0.0 to 1.0, so 0.3 means 30 %.
             Dim isLow As Boolean = SystemInformation.PowerStatus.BatteryLifePercent < 0.3
-            ' AndAlso means Switcher is only called while the battery is under 30 %.
-            If isLow AndAlso SynHelper.Switcher(SystemPowerGUID, isLow) Then
+            ' Switcher is fed every reading, so a charged battery re-arms the warning for the next
+            ' time it runs low.
+            If SynHelper.Switcher(SystemPowerGUID, isLow) AndAlso isLow Then
                 Dim response As New SynResponse
                 ' BatteryLifeRemaining is given in seconds and is -1 when Windows cannot estimate
                 ' it, for example while charging.
@@ -1192,10 +1193,10 @@ Public Class Systems : Inherits SynPlugin
         Public Sub TypeWords(cmd As TypeWordsTerm)
             Try
                 ' Only the text after "type " is sent. SendKeys gives + ^ % ~ ( ) { } [ ] special
-                ' meaning, so "hello+world" is typed with Shift held for the "w".
+                ' meaning, so each of them is braced to be typed as it is.
                 Dim value As String = SynText.TextAfter(cmd.Data.Caller.Message, "type ")
                 ' SendWait waits until the keystrokes are processed by whichever window has focus.
-                SendKeys.SendWait(value)
+                SendKeys.SendWait(Regex.Replace(value, "[+^%~(){}\[\]]", "{$0}"))
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(TypeWords)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(TypeWords), ex)
@@ -1595,10 +1596,9 @@ Public Class Systems : Inherits SynPlugin
                 Dim _gem As XmlElement = _doc.GetElementsByTagName("clips").Item(0)
 
                 For Each _m As XmlElement In _gem.GetElementsByTagName("item")
-                    ' Each saved term is wrapped in a group between word boundaries, so the term
-                    ' "mail" matches "open mail" but not "email". The term text goes into the
-                    ' regex as it is stored.
-                    Dim _searchCompleted As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "\b(" & _m.GetAttribute("value") & ")\b")
+                    ' Each saved term is wrapped in a group as a whole word, so the term "mail"
+                    ' matches "open mail" but not "email". The term text is taken literally.
+                    Dim _searchCompleted As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(_m.GetAttribute("value")) & ")(?!\w)")
 
                     Dim xx As Integer = 0
 

@@ -1,5 +1,5 @@
 // Stand-in for the host engine (Syn.Engine): the one way the host patches a gap of the Mono runtime (ShellOpener,
-// ProcessState, UptimeCounter, BatteryStatus, StartMenuFolder): a Harmony prefix, the patch class's own Prefix method.
+// ProcessState, UptimeCounter, BatteryStatus, StartMenuFolder, SendKeysBraces): a Harmony prefix, the patch class's own Prefix method.
 using System;
 using System.Reflection;
 using HarmonyLib;

@@ -36,6 +36,7 @@ namespace Syn.Engine
                 UptimeCounter.Install();
                 BatteryStatus.Install();
                 StartMenuFolder.Install();
+                SendKeysBraces.Install();
             }
             BaseDirectory = Path.GetDirectoryName(typeof(SynEngine).Assembly.Location);
             SettingsDirectory = settingsDirectory ?? Environment.GetEnvironmentVariable("SYN_SETTINGS");

@@ -9,7 +9,7 @@ namespace WMPLib
 {
     public interface IWMPMedia
     {
-        /// <summary>The value of a media attribute: Title, DisplayArtist/Author, AlbumID; "" when unknown.</summary>
+        /// <summary>The value of a media attribute: Title, DisplayArtist/Author, WM/AlbumTitle; "" when unknown.</summary>
         string getItemInfo(string bstrItemName);
     }
 
@@ -58,7 +58,7 @@ namespace WMPLib
                 string Field(int start) => Encoding.GetEncoding("iso-8859-1").GetString(tag, start, 30).TrimEnd('\0', ' ');
                 if (Field(3) != "") info["Title"] = Field(3);
                 info["Author"] = info["DisplayArtist"] = Field(33);
-                info["AlbumID"] = Field(63);
+                info["WM/AlbumTitle"] = Field(63);
             }
         }
 

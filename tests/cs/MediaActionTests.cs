@@ -79,7 +79,8 @@ namespace SynPluginsCs.Tests
             Assert.Equal("Face Detector", WebcamForms().Single().Text);
             Assert.False(avatar.AllowRotation);
             Assert.True(Pump(() => avatar.Direction != -5, 10));
-            Assert.InRange(avatar.Direction, 0, 1);
+            // The camera's first face is in the middle of its frame, so the avatar looks straight ahead.
+            Assert.InRange(avatar.Direction, 0, 0.1);
             Host.Type("stop webcam");
             Assert.True(avatar.AllowRotation);
         }

@@ -122,7 +122,12 @@ namespace SynPluginsCs.Tests
         public void PageRemovesTheSelectedContact()
         {
             AddOnPage("Pia Dunn", "pia.dunn");
+            AddOnPage("Pia Dunn", "pia.dunn.work");
             var list = Find<ListBox>("contactListBox");
+            // Of two contacts of the same name, the selected one is removed.
+            list.SelectedItem = list.Items.Cast<object>().Last(i => i.ToString() == "Pia Dunn");
+            Find<Button>("removeButton").PerformClick();
+            Assert.Equal(new[] { "pia.dunn" }, Saved().Root.Elements("contact").Where(c => (string)c.Attribute("name") == "Pia Dunn").Select(c => (string)c.Attribute("id")));
             list.SelectedItem = list.Items.Cast<object>().First(i => i.ToString() == "Pia Dunn");
             Find<Button>("removeButton").PerformClick();
             Assert.DoesNotContain(Saved().Root.Elements("contact"), c => (string)c.Attribute("name") == "Pia Dunn");
