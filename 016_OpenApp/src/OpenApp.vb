@@ -521,9 +521,8 @@ Public Class OpenApp
             Try
                 ' The search text is URL-encoded and appended to the configured url. For example,
                 ' a url ending in "?q=" with the text "red apples" gives "...?q=red+apples".
-                Dim google As String = site.SearchPath & HttpUtility.UrlEncode(site.Data.AfterDataMatch)
                 ' The resulting URL is opened with the system's default handler.
-                Process.Start(google)
+                Process.Start(site.SearchPath & HttpUtility.UrlEncode(site.Data.AfterDataMatch))
                 site.Data.Caller.Respond(SynText.Generate("OpenApp", "SearchSite", site.Name, site.Data.AfterDataMatch))
             Catch ex As Exception
                 SynLogger.Log(Me, "SearchSite", ex)
