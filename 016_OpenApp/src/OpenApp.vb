@@ -483,12 +483,12 @@ Public Class OpenApp
             Try
                 ' The search text is everything after the matched trigger phrase.
                 Dim query As String = SynText.TextAfter(cmd.Data.Caller.Message, cmd.Data.Match.Value)
-                cmd.Data.Caller.Respond("" & query)
+                cmd.Data.Caller.Respond(query)
                 ' This opens the shell's Find window. The pause gives the window time to take
                 ' focus before SendKeys types the query. With a shorter wait the keys can go to
                 ' another window. SendKeys' special characters are braced, so they are typed as
                 ' they are.
-                Dim shell As Object = CreateObject("Shell.Application").FindFiles()
+                CreateObject("Shell.Application").FindFiles()
                 Threading.Thread.Sleep(1000)
                 SendKeys.SendWait(Regex.Replace(query, "[+^%~(){}\[\]]", "{$0}"))
             Catch ex As Exception
