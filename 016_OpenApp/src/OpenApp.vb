@@ -400,21 +400,21 @@ Public Class OpenApp
         Public Overrides Sub Parse(ByVal caller As SynCaller)
             Try
                 Dim i As Integer = 0
-                Dim fileTerms As New Dictionary(Of String, DirectoryData)
+                Dim folderTerms As New Dictionary(Of String, DirectoryData)
 
                 'Add choices
-                'Add files
-                For Each file As XmlElement In SynPlugin.GetPlugin("OpenApp").SettingsFile.DocumentElement.GetElementsByTagName("folder")
-                    Dim foundFile As New DirectoryData
-                    foundFile.DirectoryName = file.GetAttribute("name")
-                    foundFile.DirectoryPath = file.GetAttribute("link")
-                    fileTerms.Add(file.GetAttribute("pattern"), foundFile)
+                'Add folders
+                For Each folder As XmlElement In SynPlugin.GetPlugin("OpenApp").SettingsFile.DocumentElement.GetElementsByTagName("folder")
+                    Dim foundFolder As New DirectoryData
+                    foundFolder.DirectoryName = folder.GetAttribute("name")
+                    foundFolder.DirectoryPath = folder.GetAttribute("link")
+                    folderTerms.Add(folder.GetAttribute("pattern"), foundFolder)
                 Next
 
-                For Each term In fileTerms.Keys
+                For Each term In folderTerms.Keys
                     Dim values As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, term)
                     For i = 0 To values.Count - 1
-                        caller.Context.AddData(fileTerms(term), values(i))
+                        caller.Context.AddData(folderTerms(term), values(i))
                     Next
                 Next
 
