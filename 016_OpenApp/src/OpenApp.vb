@@ -238,23 +238,23 @@ Public Class OpenApp
         Public Overrides Sub Parse(ByVal caller As SynCaller)
             Try
                 Dim i As Integer = 0
-                Dim searchPaths As New Dictionary(Of String, SearchEngineTerm)
+                Dim searchTerms As New Dictionary(Of String, SearchEngineTerm)
 
                 'Add choices
-                For Each searchPath As XmlElement In SynPlugin.GetPlugin("OpenApp").SettingsFile.DocumentElement.GetElementsByTagName("search")
-                    Dim termFromString As New SearchEngineTerm
-                    termFromString.Name = searchPath.GetAttribute("name")
-                    termFromString.SearchPath = searchPath.GetAttribute("url")
+                For Each searchEngine As XmlElement In SynPlugin.GetPlugin("OpenApp").SettingsFile.DocumentElement.GetElementsByTagName("search")
+                    Dim searchTerm As New SearchEngineTerm
+                    searchTerm.Name = searchEngine.GetAttribute("name")
+                    searchTerm.SearchPath = searchEngine.GetAttribute("url")
                     ' Two elements with the same pattern make Dictionary.Add throw. The catch then
                     ' logs the error, and this message gets no search matches at all.
-                    searchPaths.Add(searchPath.GetAttribute("pattern"), termFromString)
+                    searchTerms.Add(searchEngine.GetAttribute("pattern"), searchTerm)
                 Next
 
-                For Each item In searchPaths.Keys
+                For Each item In searchTerms.Keys
                     Dim values As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, item)
                     For i = 0 To values.Count - 1
                         ' The same term object is passed for every match of its pattern.
-                        caller.Context.AddData(searchPaths(item), values(i))
+                        caller.Context.AddData(searchTerms(item), values(i))
                     Next
                 Next
 
