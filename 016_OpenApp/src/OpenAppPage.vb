@@ -150,15 +150,15 @@ Public Class OpenAppPage
             If Not AppNameTextBox.Text = "" And Not AppLinkTextBox.Text = "" Then
 
                 ' Create a new application to add to the settings file
-                Dim webElement As XmlElement = myOwner.SettingsFile.CreateElement("app")
-                webElement.SetAttribute("name", AppNameTextBox.Text)
-                webElement.SetAttribute("link", AppLinkTextBox.Text)
+                Dim appElement As XmlElement = myOwner.SettingsFile.CreateElement("app")
+                appElement.SetAttribute("name", AppNameTextBox.Text)
+                appElement.SetAttribute("link", AppLinkTextBox.Text)
                 ' The pattern is the lowercased name, taken literally, as a whole word, so the
                 ' name "Notepad" gives "(?<!\w)(notepad)(?!\w)" and "C++" gives "(?<!\w)(c\+\+)(?!\w)".
-                webElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(AppNameTextBox.Text.ToLower) & ")(?!\w)")
+                appElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(AppNameTextBox.Text.ToLower) & ")(?!\w)")
 
                 ' Append this item to the document
-                myOwner.SettingsFile.DocumentElement.AppendChild(webElement)
+                myOwner.SettingsFile.DocumentElement.AppendChild(appElement)
                 ' Saving comes before the list and recognizer updates. If SaveSettings throws, the
                 ' element stays appended in memory, but the list box and recognizer are not
                 ' updated and the text boxes keep their text. The boxes are cleared last because
@@ -336,14 +336,14 @@ Public Class OpenAppPage
             If Not FolderNameTextBox.Text = "" And Not FolderPathTextBox.Text = "" Then
 
                 ' Create a new folder to add to the settings file
-                Dim webElement As XmlElement = myOwner.SettingsFile.CreateElement("folder")
-                webElement.SetAttribute("name", FolderNameTextBox.Text)
-                webElement.SetAttribute("link", FolderPathTextBox.Text)
+                Dim folderElement As XmlElement = myOwner.SettingsFile.CreateElement("folder")
+                folderElement.SetAttribute("name", FolderNameTextBox.Text)
+                folderElement.SetAttribute("link", FolderPathTextBox.Text)
                 ' The folder pattern is built the same way, so "Music" gives "(?<!\w)(music)(?!\w)".
-                webElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(FolderNameTextBox.Text.ToLower) & ")(?!\w)")
+                folderElement.SetAttribute("pattern", "(?<!\w)(" & Regex.Escape(FolderNameTextBox.Text.ToLower) & ")(?!\w)")
 
                 ' Append this item to the document
-                myOwner.SettingsFile.DocumentElement.AppendChild(webElement)
+                myOwner.SettingsFile.DocumentElement.AppendChild(folderElement)
                 myOwner.SaveSettings()
 
                 ' Add this line to the folder container
@@ -402,16 +402,16 @@ Public Class OpenAppPage
             If Not SearchNameBox.Text = "" And Not SearchLinkBox.Text = "" Then
 
                 ' Create a new search engine to add to the settings file
-                Dim webElement As XmlElement = myOwner.SettingsFile.CreateElement("search")
-                webElement.SetAttribute("name", SearchNameBox.Text)
-                webElement.SetAttribute("url", SearchLinkBox.Text)
+                Dim searchElement As XmlElement = myOwner.SettingsFile.CreateElement("search")
+                searchElement.SetAttribute("name", SearchNameBox.Text)
+                searchElement.SetAttribute("url", SearchLinkBox.Text)
                 ' A name "Google" gives "\b(search google for )\b", the name taken literally. The
                 ' closing \b follows a space, so the pattern only matches where a word character
                 ' comes right after "for ", that is, when a search term follows.
-                webElement.SetAttribute("pattern", "\b(search " & Regex.Escape(SearchNameBox.Text.ToLower) & " for )\b")
+                searchElement.SetAttribute("pattern", "\b(search " & Regex.Escape(SearchNameBox.Text.ToLower) & " for )\b")
 
                 ' Append this item to the document
-                myOwner.SettingsFile.DocumentElement.AppendChild(webElement)
+                myOwner.SettingsFile.DocumentElement.AppendChild(searchElement)
                 ' The same save-first order as in addProgramButton_Click applies here.
                 myOwner.SaveSettings()
 
