@@ -639,7 +639,7 @@ Public Class Media
         End Function
 
         Private Function SendShortcutKey(window As String, key As String) As Boolean
-            Dim b As Boolean = False
+            Dim sent As Boolean = False
             Try
                 ' Keys are sent only when the integrate setting is on ("True", as the settings page
                 ' writes it). Otherwise this returns False and callers use the built-in player.
@@ -657,11 +657,11 @@ Public Class Media
                                 ' SendKeys syntax ^ is Ctrl and braces name special keys.
                                 SendKeys.SendWait(key)
                                 SynWin32Utility.MinimizeWindow(CInt(proc.MainWindowHandle))
-                                b = True
+                                sent = True
                             Else
                                 SynWin32Utility.ActivateWindow(CInt(proc.MainWindowHandle))
                                 SendKeys.SendWait(key)
-                                b = True
+                                sent = True
                             End If
                         End If
                     Next
@@ -670,7 +670,7 @@ Public Class Media
             Catch ex As Exception
                 SynLogger.Log(Me, "SendShortcutKey", ex)
             End Try
-            Return b
+            Return sent
         End Function
 
         Public Sub PlayMovie(cmd As VideoTerm)
