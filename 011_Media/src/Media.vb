@@ -1109,7 +1109,7 @@ Public Class Media
             End Try
         End Sub
 
-        Public Sub SetAlarm(cmd As SetAlarmTerm, tem As Data.DateTimeData)
+        Public Sub SetAlarm(cmd As SetAlarmTerm, time As Data.DateTimeData)
             Try
 
                 Dim tempTime As New Date
@@ -1117,11 +1117,11 @@ Public Class Media
                 ' milliseconds are dropped. A time already past today moves to tomorrow: at 22:00,
                 ' "07:30" gives tomorrow 07:30, 34200 seconds away, while "23:00" gives today,
                 ' 3600 seconds away. A time equal to the current time stays today.
-                If tem.Value.TimeOfDay < Now.TimeOfDay Then
+                If time.Value.TimeOfDay < Now.TimeOfDay Then
                     Dim tomorrow As Date = Now.AddDays(1)
-                    tempTime = New Date(tomorrow.Year, tomorrow.Month, tomorrow.Day, tem.Value.Hour, tem.Value.Minute, tem.Value.Second)
+                    tempTime = New Date(tomorrow.Year, tomorrow.Month, tomorrow.Day, time.Value.Hour, time.Value.Minute, time.Value.Second)
                 Else
-                    tempTime = New Date(Now.Year, Now.Month, Now.Day, tem.Value.Hour, tem.Value.Minute, tem.Value.Second)
+                    tempTime = New Date(Now.Year, Now.Month, Now.Day, time.Value.Hour, time.Value.Minute, time.Value.Second)
                 End If
                 ' Only one alarm exists; a new SetAlarm replaces the earlier time.
                 theTime = tempTime
@@ -1133,11 +1133,11 @@ Public Class Media
             End Try
 
         End Sub
-        Public Sub SetAlarm(cmd As SetAlarmTerm, tem As Data.TimeSpanData)
+        Public Sub SetAlarm(cmd As SetAlarmTerm, span As Data.TimeSpanData)
             Try
                 Dim tempTime As New Date
                 ' The span becomes an absolute moment, which StartAlarmService compares with Now.
-                tempTime = SynText.GetTimeAfterTimeSpan(tem.Value)
+                tempTime = SynText.GetTimeAfterTimeSpan(span.Value)
                 theTime = tempTime
                 cmd.Data.Caller.Respond("Media", "SetAlarm", SynText.TimeSpanSentence(CInt((tempTime - Now).TotalSeconds)))
                 mainAlarmService.Enabled = True
