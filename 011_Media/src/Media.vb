@@ -1125,8 +1125,7 @@ Public Class Media
                 End If
                 ' Only one alarm exists; a new SetAlarm replaces the earlier time.
                 theTime = tempTime
-                Dim remaining As TimeSpan = (tempTime - Now)
-                cmd.Data.Caller.Respond("Media", "SetAlarm", SynText.TimeSpanSentence(CInt(remaining.TotalSeconds)))
+                cmd.Data.Caller.Respond("Media", "SetAlarm", SynText.TimeSpanSentence(CInt((tempTime - Now).TotalSeconds)))
                 mainAlarmService.Enabled = True
             Catch ex As Exception
                 SynLogger.Log(Me, "SetAlarm", ex)
