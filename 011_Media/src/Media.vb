@@ -529,8 +529,7 @@ Public Class Media
         ''' </summary>
         Private Function GetCurrentPlayer() As MediaPlayers
             Try
-                Dim processList As New List(Of Process)(Process.GetProcesses())
-                For Each p As Process In processList
+                For Each p As Process In Process.GetProcesses()
                     If p.MainWindowHandle.ToInt32 <> 0 Then
                         If p.ProcessName.ToLower.Contains("wmplayer") Then
                             Return MediaPlayers.Windows
@@ -644,8 +643,7 @@ Public Class Media
                 ' Keys are sent only when the integrate setting is on ("True", as the settings page
                 ' writes it). Otherwise this returns False and callers use the built-in player.
                 If CBool(GetPlugin("Media").SettingsFile.GetElementsByTagName("integrate").Item(0).InnerText) Then
-                    Dim myProcesses As New List(Of Process)(Process.GetProcesses())
-                    For Each proc As Process In myProcesses
+                    For Each proc As Process In Process.GetProcesses()
                         ' Every process whose name contains the text receives the key, not just
                         ' the first. The result is True if any process matched. A minimized window
                         ' is activated for the key and minimized again; other windows stay in
