@@ -78,8 +78,8 @@ namespace MediaAction
             {
                 try
                 {
-                    SynPlugin M = SynPlugin.GetPlugin("MediaAction");
-                    webForm = new WebcamForm(WebcamForm.ModeType.MotionDetector, M);
+                    SynPlugin plugin = SynPlugin.GetPlugin("MediaAction");
+                    webForm = new WebcamForm(WebcamForm.ModeType.MotionDetector, plugin);
                     
                     webForm.myCaller = cmd.Data.Caller;
                     // The text after the matched phrase is kept as the message for the window to
@@ -88,7 +88,7 @@ namespace MediaAction
                     
                     // The "trigger" setting holds the wait time in seconds set on the settings
                     // page. Non-numeric text throws, so the window is not shown.
-                    webForm.TriggerDelay = Convert.ToInt32(M.SettingsFile.DocumentElement.GetElementsByTagName("trigger").Item(0).InnerText);
+                    webForm.TriggerDelay = Convert.ToInt32(plugin.SettingsFile.DocumentElement.GetElementsByTagName("trigger").Item(0).InnerText);
                     webForm.Show();
                     cmd.Data.Caller.Respond(new SynResponse { Priority = SynResponse.ResponsePriority.Never, Message = SynText.Generate("MediaAction", "ExecuteReturn:objectAction", webForm.ToCallMessage) });
 
@@ -106,8 +106,7 @@ namespace MediaAction
             {
                 try
                 {
-                    SynPlugin M = SynPlugin.GetPlugin("MediaAction");
-                    webForm = new WebcamForm(WebcamForm.ModeType.FaceDetector, M);
+                    webForm = new WebcamForm(WebcamForm.ModeType.FaceDetector, SynPlugin.GetPlugin("MediaAction"));
                    
                     webForm.Show();
                     cmd.Data.Caller.Respond(new SynResponse { Priority = SynResponse.ResponsePriority.Never, Message = SynText.Generate("MediaAction", "StartCamera") });
@@ -126,8 +125,7 @@ namespace MediaAction
             {
                 try
                 {
-                    SynPlugin M = SynPlugin.GetPlugin("MediaAction");
-                    webForm = new WebcamForm(WebcamForm.ModeType.Normal, M);
+                    webForm = new WebcamForm(WebcamForm.ModeType.Normal, SynPlugin.GetPlugin("MediaAction"));
                     webForm.Show();
                     cmd.Data.Caller.Respond(new SynResponse { Priority = SynResponse.ResponsePriority.Never, Message = SynText.Generate("MediaAction", "StartCamera") });
 
