@@ -235,8 +235,7 @@ namespace MediaAction
                 {
                     for (int i = 0; i < videoDevices.Count; i++)
                     {
-                        string name = videoDevices[i].Name;
-                        cameraList.Add(name);
+                        cameraList.Add(videoDevices[i].Name);
                     }
                 }
 
