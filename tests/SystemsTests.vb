@@ -463,7 +463,7 @@ Public Class SystemsTests
         Dim shots As String = Path.GetTempPath() & "SynPageShots"
         Dim before As Integer = Engine.Responses.Count
         Browse("screenshotBrowseButton", shots)
-        Assert.Equal(shots, Page().Controls("TextBox1").Text)
+        Assert.Equal(shots, Page().Controls("screenshotFolderTextBox").Text)
         Assert.Equal(shots, LoadSaved().GetElementsByTagName("screenshotfolder").Item(0).InnerText)
         Assert.Equal("The screenshot folder is saved.", Engine.Responses(before).Message)
         Dim walls As String = Path.GetTempPath() & "SynPageWalls"
@@ -479,9 +479,9 @@ Public Class SystemsTests
         item.InnerText = "Dentist at noon"
         Settings.DocumentElement.AppendChild(item)
         Dim fresh As Control = Activator.CreateInstance(Page().GetType(), Plugin)
-        Assert.Equal(Settings.GetElementsByTagName("screenshotfolder").Item(0).InnerText, fresh.Controls("TextBox1").Text)
+        Assert.Equal(Settings.GetElementsByTagName("screenshotfolder").Item(0).InnerText, fresh.Controls("screenshotFolderTextBox").Text)
         Assert.Equal("Your agenda", fresh.Controls("remindersLabel").Text)
-        Dim list As ListBox = fresh.Controls("ListContainer1")
+        Dim list As ListBox = fresh.Controls("remindersListBox")
         list.SelectedItem = list.Items.Cast(Of Object).Single(Function(i) i.Value = "Dentist at noon")
         CType(fresh.Controls("removeReminderButton"), Button).PerformClick()
         Assert.DoesNotContain(list.Items.Cast(Of Object), Function(i) i.Value = "Dentist at noon")

@@ -3,13 +3,13 @@ Partial Class SystemPage
 
     Private Sub InitializeComponent()
         Me.screenshotFolderLabel = New Syn.Theme.Controls.MetroLabel()
-        Me.TextBox1 = New Syn.Theme.Controls.MetroTextBox()
+        Me.screenshotFolderTextBox = New Syn.Theme.Controls.MetroTextBox()
         Me.screenshotBrowseButton = New Syn.Theme.Controls.MetroButton()
         Me.wallpaperBrowseButton = New Syn.Theme.Controls.MetroButton()
-        Me.TextBox2 = New Syn.Theme.Controls.MetroTextBox()
+        Me.wallpaperFolderTextBox = New Syn.Theme.Controls.MetroTextBox()
         Me.wallpaperFolderLabel = New Syn.Theme.Controls.MetroLabel()
         Me.remindersLabel = New Syn.Theme.Controls.MetroLabel()
-        Me.ListContainer1 = New Syn.Theme.Extension.MetroListBox()
+        Me.remindersListBox = New Syn.Theme.Extension.MetroListBox()
         Me.removeReminderButton = New Syn.Theme.Controls.MetroButton()
         Me.SuspendLayout()
         '
@@ -22,18 +22,18 @@ Partial Class SystemPage
         Me.screenshotFolderLabel.TabIndex = 0
         Me.screenshotFolderLabel.Text = "Screenshot Folder"
         '
-        'TextBox1
+        'screenshotFolderTextBox
         '
-        Me.TextBox1.Lines = New String(-1) {}
-        Me.TextBox1.Location = New System.Drawing.Point(49, 51)
-        Me.TextBox1.MaxLength = 32767
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
-        Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.None
-        Me.TextBox1.SelectedText = ""
-        Me.TextBox1.Size = New System.Drawing.Size(518, 23)
-        Me.TextBox1.TabIndex = 1
-        Me.TextBox1.UseSelectable = True
+        Me.screenshotFolderTextBox.Lines = New String(-1) {}
+        Me.screenshotFolderTextBox.Location = New System.Drawing.Point(49, 51)
+        Me.screenshotFolderTextBox.MaxLength = 32767
+        Me.screenshotFolderTextBox.Name = "screenshotFolderTextBox"
+        Me.screenshotFolderTextBox.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
+        Me.screenshotFolderTextBox.ScrollBars = System.Windows.Forms.ScrollBars.None
+        Me.screenshotFolderTextBox.SelectedText = ""
+        Me.screenshotFolderTextBox.Size = New System.Drawing.Size(518, 23)
+        Me.screenshotFolderTextBox.TabIndex = 1
+        Me.screenshotFolderTextBox.UseSelectable = True
         '
         'screenshotBrowseButton
         '
@@ -53,18 +53,18 @@ Partial Class SystemPage
         Me.wallpaperBrowseButton.Text = "Browse.."
         Me.wallpaperBrowseButton.UseSelectable = True
         '
-        'TextBox2
+        'wallpaperFolderTextBox
         '
-        Me.TextBox2.Lines = New String(-1) {}
-        Me.TextBox2.Location = New System.Drawing.Point(49, 127)
-        Me.TextBox2.MaxLength = 32767
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
-        Me.TextBox2.ScrollBars = System.Windows.Forms.ScrollBars.None
-        Me.TextBox2.SelectedText = ""
-        Me.TextBox2.Size = New System.Drawing.Size(518, 23)
-        Me.TextBox2.TabIndex = 4
-        Me.TextBox2.UseSelectable = True
+        Me.wallpaperFolderTextBox.Lines = New String(-1) {}
+        Me.wallpaperFolderTextBox.Location = New System.Drawing.Point(49, 127)
+        Me.wallpaperFolderTextBox.MaxLength = 32767
+        Me.wallpaperFolderTextBox.Name = "wallpaperFolderTextBox"
+        Me.wallpaperFolderTextBox.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
+        Me.wallpaperFolderTextBox.ScrollBars = System.Windows.Forms.ScrollBars.None
+        Me.wallpaperFolderTextBox.SelectedText = ""
+        Me.wallpaperFolderTextBox.Size = New System.Drawing.Size(518, 23)
+        Me.wallpaperFolderTextBox.TabIndex = 4
+        Me.wallpaperFolderTextBox.UseSelectable = True
         '
         'wallpaperFolderLabel
         '
@@ -84,14 +84,14 @@ Partial Class SystemPage
         Me.remindersLabel.TabIndex = 6
         Me.remindersLabel.Text = "Your Reminders"
         '
-        'ListContainer1
+        'remindersListBox
         '
-        Me.ListContainer1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.ListContainer1.Location = New System.Drawing.Point(49, 207)
-        Me.ListContainer1.Name = "ListContainer1"
-        Me.ListContainer1.Size = New System.Drawing.Size(599, 209)
-        Me.ListContainer1.TabIndex = 7
-        Me.ListContainer1.UseSelectable = True
+        Me.remindersListBox.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.remindersListBox.Location = New System.Drawing.Point(49, 207)
+        Me.remindersListBox.Name = "remindersListBox"
+        Me.remindersListBox.Size = New System.Drawing.Size(599, 209)
+        Me.remindersListBox.TabIndex = 7
+        Me.remindersListBox.UseSelectable = True
         '
         'removeReminderButton
         '
@@ -105,13 +105,13 @@ Partial Class SystemPage
         'SystemPage
         '
         Me.Controls.Add(Me.removeReminderButton)
-        Me.Controls.Add(Me.ListContainer1)
+        Me.Controls.Add(Me.remindersListBox)
         Me.Controls.Add(Me.remindersLabel)
         Me.Controls.Add(Me.wallpaperBrowseButton)
-        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.wallpaperFolderTextBox)
         Me.Controls.Add(Me.wallpaperFolderLabel)
         Me.Controls.Add(Me.screenshotBrowseButton)
-        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.screenshotFolderTextBox)
         Me.Controls.Add(Me.screenshotFolderLabel)
         Me.Name = "SystemPage"
         Me.Size = New System.Drawing.Size(701, 530)
@@ -121,13 +121,13 @@ Partial Class SystemPage
     End Sub
 
     Friend WithEvents screenshotFolderLabel As Syn.Theme.Controls.MetroLabel
-    Friend WithEvents TextBox1 As Syn.Theme.Controls.MetroTextBox
+    Friend WithEvents screenshotFolderTextBox As Syn.Theme.Controls.MetroTextBox
     Friend WithEvents screenshotBrowseButton As Syn.Theme.Controls.MetroButton
     Friend WithEvents wallpaperBrowseButton As Syn.Theme.Controls.MetroButton
-    Friend WithEvents TextBox2 As Syn.Theme.Controls.MetroTextBox
+    Friend WithEvents wallpaperFolderTextBox As Syn.Theme.Controls.MetroTextBox
     Friend WithEvents wallpaperFolderLabel As Syn.Theme.Controls.MetroLabel
     Friend WithEvents remindersLabel As Syn.Theme.Controls.MetroLabel
-    Friend WithEvents ListContainer1 As Syn.Theme.Extension.MetroListBox
+    Friend WithEvents remindersListBox As Syn.Theme.Extension.MetroListBox
     Friend WithEvents removeReminderButton As Syn.Theme.Controls.MetroButton
 
 End Class

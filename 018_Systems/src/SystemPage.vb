@@ -23,8 +23,8 @@ Public Partial Class SystemPage
                         ' reminders with the same text appear once.
                         AddItem(element.GetAttribute("time") & "::" & element.InnerText, element.InnerText)
                     Next
-                    TextBox1.Text = .GetElementsByTagName("screenshotfolder").Item(0)?.InnerText
-                    TextBox2.Text = .GetElementsByTagName("wallpaperfolder").Item(0)?.InnerText
+                    screenshotFolderTextBox.Text = .GetElementsByTagName("screenshotfolder").Item(0)?.InnerText
+                    wallpaperFolderTextBox.Text = .GetElementsByTagName("wallpaperfolder").Item(0)?.InnerText
                 End With
             Catch ex As Exception
 
@@ -49,8 +49,8 @@ Public Partial Class SystemPage
     ''' </summary>
     Sub AddItem(ByVal display As String, ByVal value As String)
         Try
-            If Not ListContainer1.ContainsItem(value) Then
-                ListContainer1.AddItem(display, value)
+            If Not remindersListBox.ContainsItem(value) Then
+                remindersListBox.AddItem(display, value)
             End If
         Catch ex As Exception
             SynLogger.Log(Me, "AddItem", ex)
@@ -62,10 +62,10 @@ Public Partial Class SystemPage
             Dim explorer As New FolderBrowserDialog
 
             If explorer.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                TextBox1.Text = explorer.SelectedPath
+                screenshotFolderTextBox.Text = explorer.SelectedPath
                 ' The XML is updated before SaveSettings writes it out. If the element is
                 ' missing, the text box shows the new path but nothing is saved.
-                myOwner.SettingsFile.GetElementsByTagName("screenshotfolder").Item(0).InnerText = TextBox1.Text
+                myOwner.SettingsFile.GetElementsByTagName("screenshotfolder").Item(0).InnerText = screenshotFolderTextBox.Text
                 myOwner.SaveSettings()
                 myOwner.Engine.MainCaller.Respond(SynText.Generate(myOwner, "screenshotBrowseButton:click"))
             End If
@@ -79,12 +79,12 @@ Public Partial Class SystemPage
             Dim explorer As New FolderBrowserDialog
 
             If explorer.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                TextBox2.Text = explorer.SelectedPath
+                wallpaperFolderTextBox.Text = explorer.SelectedPath
 
                 ' Both folders are written back from the text boxes, so the screenshot path is
                 ' saved again here too.
-                myOwner.SettingsFile.GetElementsByTagName("screenshotfolder").Item(0).InnerText = TextBox1.Text
-                myOwner.SettingsFile.GetElementsByTagName("wallpaperfolder").Item(0).InnerText = TextBox2.Text
+                myOwner.SettingsFile.GetElementsByTagName("screenshotfolder").Item(0).InnerText = screenshotFolderTextBox.Text
+                myOwner.SettingsFile.GetElementsByTagName("wallpaperfolder").Item(0).InnerText = wallpaperFolderTextBox.Text
 
                 myOwner.SaveSettings()
                 myOwner.Engine.MainCaller.Respond("Settings saved.")
@@ -99,11 +99,11 @@ Public Partial Class SystemPage
             ' Exit For is needed because RemoveChild changes the live list being looped over.
             For Each reminder As Xml.XmlNode In myOwner.SettingsFile.GetElementsByTagName("agenda")
                 ' Matching ignores case, and only the first matching reminder is removed.
-                If reminder.InnerText.ToLower = ListContainer1.SelectedItem.Value.ToLower Then
+                If reminder.InnerText.ToLower = remindersListBox.SelectedItem.Value.ToLower Then
                     ' RemoveChild only works on reminders placed directly under the root
                     ' element.
                     myOwner.SettingsFile.DocumentElement.RemoveChild(reminder)
-                    ListContainer1.RemoveItem(ListContainer1.SelectedItem)
+                    remindersListBox.RemoveItem(remindersListBox.SelectedItem)
                     myOwner.SaveSettings()
                     Exit For
                 End If
