@@ -229,8 +229,7 @@ Public Class Systems : Inherits SynPlugin
     Public Function GMTHour() As String
         ' The "h" format gives the hour of the local clock on a 12-hour dial without a leading
         ' zero. For example, 14:05 becomes "2:05", and the split keeps "2".
-        Dim _time As String = Now.ToString("h:mm").ToString
-        Return _time.Split(":")(0).ToString
+        Return Now.ToString("h:mm").Split(":")(0)
     End Function
     ''' <summary>
     ''' Returns the current hour from 0 to 24 format
