@@ -868,8 +868,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub CheckInternet(cmd As CheckInternetTerm)
             Try
-                Dim available As Boolean = SynFunctionUtility.IsInternetAvailable
-                If available Then
+                If SynFunctionUtility.IsInternetAvailable Then
                     cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(CheckInternet) & ":true"))
                 Else
                     cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(CheckInternet) & ":false"))
