@@ -988,7 +988,7 @@ Public Class Systems : Inherits SynPlugin
                 Dim cpuName As String = cpuDetail(0).GetProperty("Name")
                 Dim cpuCore As String = cpuDetail(0).GetProperty("NumberOfCores")
                 Dim cpuDescription As String = cpuDetail(0).GetProperty("Description")
-                Dim cpuSpeed As String = cpuDetail(0).GetProperty("AddressWidth")
+                Dim cpuAddressWidth As String = cpuDetail(0).GetProperty("AddressWidth")
 
                 Dim ramTotal As String = SynFunctionUtility.ConvertBytesToString(My.Computer.Info.TotalPhysicalMemory)
 
