@@ -1007,8 +1007,7 @@ Public Class Systems : Inherits SynPlugin
                 Dim OSDescription As String = My.Computer.Info.OSFullName
                 ' The nine arguments must stay in this order to fill the placeholders of the
                 ' "TotalInformation" template.
-                Dim result As String = SynText.Generate("Systems", NameOf(SystemDetail) & ":TotalInformation", cpuName, cpuCore, cpuDescription, ramCount, ramDescription, ramTotal, driveCount, driveDescription, OSDescription)
-                cmd.Data.Caller.Respond(result)
+                cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(SystemDetail) & ":TotalInformation", cpuName, cpuCore, cpuDescription, ramCount, ramDescription, ramTotal, driveCount, driveDescription, OSDescription))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(SystemDetail), ex)
             End Try
