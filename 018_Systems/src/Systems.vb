@@ -1108,8 +1108,7 @@ Public Class Systems : Inherits SynPlugin
         Public Sub SetAgenda(cmd As SetAgendaTerm, day As Data.DayOfWeekData)
             Try
                 Dim _date As DateTime = SynText.DateOfDay(day.Value)
-                Dim _sp As SynPlugin = SynPlugin.GetPlugin("Systems")
-                Dim _setting As XmlDocument = _sp.SettingsFile
+                Dim _setting As XmlDocument = SynPlugin.GetPlugin("Systems").SettingsFile
                 Dim SettingLoc As String = SynPlugin.GetPlugin("Systems").SettingsFilePath
                 Dim _root As XmlElement = _setting.CreateElement("agenda")
                 ' Setting an agenda item takes three turns. The first call asks "what", the second
