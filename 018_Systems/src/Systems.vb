@@ -1110,7 +1110,7 @@ Public Class Systems : Inherits SynPlugin
                 Dim _date As DateTime = SynText.DateOfDay(day.Value)
                 Dim _setting As XmlDocument = SynPlugin.GetPlugin("Systems").SettingsFile
                 Dim SettingLoc As String = SynPlugin.GetPlugin("Systems").SettingsFilePath
-                Dim _root As XmlElement = _setting.CreateElement("agenda")
+                Dim _agenda As XmlElement = _setting.CreateElement("agenda")
                 ' Setting an agenda item takes three turns. The first call asks "what", the second
                 ' stores the answer and asks "time", and the third saves the entry. The element
                 ' created above is only appended on the third turn.
@@ -1132,10 +1132,10 @@ Public Class Systems : Inherits SynPlugin
                             ' Date.ToString uses the current culture, and GetAgenda reads the
                             ' value back with DateTime.Parse. If the system culture changes
                             ' between saving and reading, parsing can fail or swap day and month.
-                            _root.SetAttribute("time", _fulldate.ToString)
+                            _agenda.SetAttribute("time", _fulldate.ToString)
                             Dim _value As String = cmd.Data.Caller.Tag
-                            _root.InnerText = _value
-                            _setting.DocumentElement.AppendChild(_root)
+                            _agenda.InnerText = _value
+                            _setting.DocumentElement.AppendChild(_agenda)
                             _setting.Save(SettingLoc)
                             ' This runs after the file is saved, so the entry already exists on
                             ' disk when the page is updated. The page key is the date text and the
