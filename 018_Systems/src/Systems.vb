@@ -1176,11 +1176,9 @@ Public Class Systems : Inherits SynPlugin
                 If _agenda.Count = 0 Then
                     cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(GetAgenda) & ":notFound", day.Value.ToString))
                 ElseIf _agenda.Count = 1 Then
-                    Dim _response As String = SynText.Generate("Systems", NameOf(GetAgenda) & ":foundSingle", _agenda.Count.ToString, day.Value.ToString, _all)
-                    cmd.Data.Caller.Respond(_response)
+                    cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(GetAgenda) & ":foundSingle", _agenda.Count.ToString, day.Value.ToString, _all))
                 ElseIf _agenda.Count > 1 Then
-                    Dim _response As String = SynText.Generate("Systems", NameOf(GetAgenda) & ":foundMultiple", _agenda.Count.ToString, day.Value.ToString, _all)
-                    cmd.Data.Caller.Respond(_response)
+                    cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(GetAgenda) & ":foundMultiple", _agenda.Count.ToString, day.Value.ToString, _all))
                 End If
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(GetAgenda), ex)
