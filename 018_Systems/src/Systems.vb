@@ -1155,9 +1155,8 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub GetAgenda(cmd As GetAgendaTerm, day As Data.DayOfWeekData)
             Try
-                Dim oplugin As SynPlugin = SynPlugin.GetPlugin("Systems")
                 Dim _agenda As New List(Of String)
-                For Each agenda As XmlElement In oplugin.SettingsFile.GetElementsByTagName("agenda")
+                For Each agenda As XmlElement In SynPlugin.GetPlugin("Systems").SettingsFile.GetElementsByTagName("agenda")
                     ' A malformed "time" attribute throws here and stops the whole listing; the
                     ' only trace is the log entry.
                     Dim _value As DateTime = DateTime.Parse(agenda.GetAttribute("time"))
