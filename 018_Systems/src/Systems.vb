@@ -1455,7 +1455,7 @@ Public Class Systems : Inherits SynPlugin
                 If My.Computer.Clipboard.ContainsText Then
                     ' The "clips" element must exist in the settings file. Otherwise the append
                     ' below throws and the error is logged.
-                    Dim _gem As XmlElement = SynPlugin.GetPlugin("Systems").SettingsFile.GetElementsByTagName("clips").Item(0)
+                    Dim _clips As XmlElement = SynPlugin.GetPlugin("Systems").SettingsFile.GetElementsByTagName("clips").Item(0)
                     Dim _newItem As XmlElement = SynPlugin.GetPlugin("Systems").SettingsFile.CreateElement("item")
                     ' This overload of Question returns the user's answer here. An empty answer
                     ' saves nothing and sends no reply.
@@ -1467,7 +1467,7 @@ Public Class Systems : Inherits SynPlugin
                         ' these two parts.
                         _newItem.SetAttribute("value", Prompt)
                         _newItem.InnerText = My.Computer.Clipboard.GetText
-                        _gem.AppendChild(_newItem)
+                        _clips.AppendChild(_newItem)
                         SynPlugin.GetPlugin("Systems").SaveSettings()
 
                         cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(SaveClipboard) & ":done"))
@@ -1482,16 +1482,16 @@ Public Class Systems : Inherits SynPlugin
         Public Sub RunClipboard(link As DownloadLink)
             Try
                 Dim _Doc As XmlDocument = SynPlugin.GetPlugin("Systems").SettingsFile
-                Dim _MagicGem As XmlElement = _Doc.GetElementsByTagName("clips").Item(0)
+                Dim _clips As XmlElement = _Doc.GetElementsByTagName("clips").Item(0)
                 Dim _found As Boolean = False
-                For Each GemItem As XmlElement In _MagicGem.GetElementsByTagName("item")
+                For Each clipItem As XmlElement In _clips.GetElementsByTagName("item")
                     ' The first item whose "value" equals the matched text wins. Later items with
                     ' the same term are never run.
-                    If GemItem.GetAttribute("value") = link.Data.Match.Value Then
-                        Dim website As String = GemItem.InnerText
+                    If clipItem.GetAttribute("value") = link.Data.Match.Value Then
+                        Dim website As String = clipItem.InnerText
                         ' The stored clipboard text is handed to the shell as is, so it may be a
                         ' web address, a file path or a program name.
-                        Diagnostics.Process.Start(GemItem.InnerText)
+                        Diagnostics.Process.Start(clipItem.InnerText)
                         _found = True
                         Exit For
                     End If
@@ -1586,9 +1586,9 @@ Public Class Systems : Inherits SynPlugin
                 Dim _doc As XmlDocument = SynPlugin.GetPlugin("Systems").SettingsFile
                 ' The settings file must hold a "clips" element. If Item(0) is Nothing, the loop
                 ' below throws, the error is logged, and no link is added for any term.
-                Dim _gem As XmlElement = _doc.GetElementsByTagName("clips").Item(0)
+                Dim _clips As XmlElement = _doc.GetElementsByTagName("clips").Item(0)
 
-                For Each _m As XmlElement In _gem.GetElementsByTagName("item")
+                For Each _m As XmlElement In _clips.GetElementsByTagName("item")
                     ' Each saved term is wrapped in a group as a whole word, so the term "mail"
                     ' matches "open mail" but not "email". The term text is taken literally.
                     Dim _searchCompleted As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(_m.GetAttribute("value")) & ")(?!\w)")
