@@ -1488,7 +1488,6 @@ Public Class Systems : Inherits SynPlugin
                     ' The first item whose "value" equals the matched text wins. Later items with
                     ' the same term are never run.
                     If clipItem.GetAttribute("value") = link.Data.Match.Value Then
-                        Dim website As String = clipItem.InnerText
                         ' The stored clipboard text is handed to the shell as is, so it may be a
                         ' web address, a file path or a program name.
                         Diagnostics.Process.Start(clipItem.InnerText)
