@@ -1481,8 +1481,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub RunClipboard(link As DownloadLink)
             Try
-                Dim _Doc As XmlDocument = SynPlugin.GetPlugin("Systems").SettingsFile
-                Dim _clips As XmlElement = _Doc.GetElementsByTagName("clips").Item(0)
+                Dim _clips As XmlElement = SynPlugin.GetPlugin("Systems").SettingsFile.GetElementsByTagName("clips").Item(0)
                 Dim _found As Boolean = False
                 For Each clipItem As XmlElement In _clips.GetElementsByTagName("item")
                     ' The first item whose "value" equals the matched text wins. Later items with
@@ -1582,10 +1581,9 @@ Public Class Systems : Inherits SynPlugin
         Public Overrides Sub Parse(caller As SynCaller)
 
             Try
-                Dim _doc As XmlDocument = SynPlugin.GetPlugin("Systems").SettingsFile
                 ' The settings file must hold a "clips" element. If Item(0) is Nothing, the loop
                 ' below throws, the error is logged, and no link is added for any term.
-                Dim _clips As XmlElement = _doc.GetElementsByTagName("clips").Item(0)
+                Dim _clips As XmlElement = SynPlugin.GetPlugin("Systems").SettingsFile.GetElementsByTagName("clips").Item(0)
 
                 For Each _m As XmlElement In _clips.GetElementsByTagName("item")
                     ' Each saved term is wrapped in a group as a whole word, so the term "mail"
