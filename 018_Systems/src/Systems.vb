@@ -1585,18 +1585,18 @@ Public Class Systems : Inherits SynPlugin
                 ' below throws, the error is logged, and no link is added for any term.
                 Dim _clips As XmlElement = SynPlugin.GetPlugin("Systems").SettingsFile.GetElementsByTagName("clips").Item(0)
 
-                For Each _m As XmlElement In _clips.GetElementsByTagName("item")
+                For Each _clipItem As XmlElement In _clips.GetElementsByTagName("item")
                     ' Each saved term is wrapped in a group as a whole word, so the term "mail"
                     ' matches "open mail" but not "email". The term text is taken literally.
-                    Dim _searchCompleted As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(_m.GetAttribute("value")) & ")(?!\w)")
+                    Dim _matches As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(_clipItem.GetAttribute("value")) & ")(?!\w)")
 
-                    Dim xx As Integer = 0
+                    Dim i As Integer = 0
 
                     ' Every occurrence gets its own DownloadLink. A term said twice in one message
                     ' yields two links, and two saved terms that both match yield one link each.
-                    For xx = 0 To _searchCompleted.Count - 1 Step +1
+                    For i = 0 To _matches.Count - 1 Step +1
                         Dim item As New DownloadLink
-                        caller.Context.AddData(item, _searchCompleted(xx))
+                        caller.Context.AddData(item, _matches(i))
                     Next
                 Next
             Catch ex As Exception
