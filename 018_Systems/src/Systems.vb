@@ -1595,8 +1595,7 @@ Public Class Systems : Inherits SynPlugin
                     ' Every occurrence gets its own DownloadLink. A term said twice in one message
                     ' yields two links, and two saved terms that both match yield one link each.
                     For i = 0 To _matches.Count - 1 Step +1
-                        Dim item As New DownloadLink
-                        caller.Context.AddData(item, _matches(i))
+                        caller.Context.AddData(New DownloadLink, _matches(i))
                     Next
                 Next
             Catch ex As Exception
