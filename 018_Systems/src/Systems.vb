@@ -288,10 +288,10 @@ Public Class Systems : Inherits SynPlugin
     Public Function RamUnstable() As Boolean
         ' This is free memory as a percentage of total. For example, 2 GB free of 8 GB gives 25,
         ' which is the value the switch is tested with.
-        Dim stable As Double = SynFunctionUtility.AvailableRAM / SynFunctionUtility.TotalRAM * 100
+        Dim freePercent As Double = SynFunctionUtility.AvailableRAM / SynFunctionUtility.TotalRAM * 100
         'this switch will check if teh memory is below the threshold. And when that happens, turns on. After this, the voice engine will 
         'turn and respond to the memory level. It will keep repeating until the memory situation is cleared.
-        Return MemSwitch.IsOff(stable)
+        Return MemSwitch.IsOff(freePercent)
     End Function
 
     ''' <summary>
@@ -300,10 +300,10 @@ Public Class Systems : Inherits SynPlugin
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function RamStable() As Boolean
-        Dim stable As Double = SynFunctionUtility.AvailableRAM / SynFunctionUtility.TotalRAM * 100
+        Dim freePercent As Double = SynFunctionUtility.AvailableRAM / SynFunctionUtility.TotalRAM * 100
         'this switch will check if teh memory is below the threshold. And when that happens, turns on. After this, the voice engine will 
         'turn and respond to the memory level. It will keep repeating until the memory situation is cleared.
-        Return MemSwitch.IsOn(stable)
+        Return MemSwitch.IsOn(freePercent)
     End Function
 
     ''' <summary>
