@@ -35,14 +35,14 @@ Public Class ChatBotMetroPage
             Next
             SelectVerbotComboBox.SelectedIndex = SelectVerbotComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("verbot").Item(0).InnerText)
 
-            SelectBotLabel.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:selectBotLabel")
-            BotIdLabel.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:botIDLabel")
-            saveIDButton.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:saveIDButton")
-            editLabel.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:editLabel")
-            addSwatchButton.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:addSwatchButton")
-            patternLabel.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:patternLabel")
-            replyLabel.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:replyLabel")
-            selectVerbotLabel.Text = SynText.Generate(DirectCast(myOwner, SynPlugin), "page:selectVerbotLabel")
+            SelectBotLabel.Text = SynText.Generate(myOwner, "page:selectBotLabel")
+            BotIdLabel.Text = SynText.Generate(myOwner, "page:botIDLabel")
+            saveIDButton.Text = SynText.Generate(myOwner, "page:saveIDButton")
+            editLabel.Text = SynText.Generate(myOwner, "page:editLabel")
+            addSwatchButton.Text = SynText.Generate(myOwner, "page:addSwatchButton")
+            patternLabel.Text = SynText.Generate(myOwner, "page:patternLabel")
+            replyLabel.Text = SynText.Generate(myOwner, "page:replyLabel")
+            selectVerbotLabel.Text = SynText.Generate(myOwner, "page:selectVerbotLabel")
 
         Catch ex As Exception
             synlogger.log(Me, "Constructor", ex)
@@ -184,21 +184,21 @@ Public Class ChatBotMetroPage
     ''' Hover handlers show localized help text in the settings panel.
     ''' </summary>
     Private Sub SelectChatBoxComboBox_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles SelectChatBoxComboBox.MouseEnter
-        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(DirectCast(Me.myOwner, SynPlugin), "display:selectChatBotComboBox"))
+        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(Me.myOwner, "display:selectChatBotComboBox"))
     End Sub
 
     Private Sub BotIdTextBox_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles BotIdTextBox.MouseEnter
-        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(DirectCast(Me.myOwner, SynPlugin), "display:botIdTextBox"))
+        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(Me.myOwner, "display:botIdTextBox"))
     End Sub
 
     Private Sub MetroListBox1_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles MetroListBox1.MouseEnter
-        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(DirectCast(Me.myOwner, SynPlugin), "display:listView1"))
+        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(Me.myOwner, "display:listView1"))
     End Sub
 
     Private Sub ChatBotMetroPage_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles Me.MouseEnter
-        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(DirectCast(Me.myOwner, SynPlugin), "display:chatBotPage"))
+        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(Me.myOwner, "display:chatBotPage"))
     End Sub
     Private Sub saveIDButton_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles saveIDButton.MouseEnter
-        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(DirectCast(Me.myOwner, SynPlugin), "display:saveButton"))
+        Me.myOwner.Engine.SettingsPanel.DisplayInformation(SynText.Generate(Me.myOwner, "display:saveButton"))
     End Sub
 End Class
