@@ -11,8 +11,8 @@ Partial Public Class MsnMessenger
     ''' </summary>
     Private server As Object = messenger.Nameserver
 
-	Private jargonpassword As String
-	Private jargonID As String
+	Private password As String
+	Private username As String
     Private displayName As String
     Private personalMessage As String
 
@@ -43,13 +43,13 @@ Partial Public Class MsnMessenger
 
 
 
-            jargonID = msnElement.GetElementsByTagName("username").Item(0).InnerText
-            jargonpassword = Syn.Engine.SynHelper.Decrypt(msnElement.GetElementsByTagName("password").Item(0).InnerText, "")
+            username = msnElement.GetElementsByTagName("username").Item(0).InnerText
+            password = Syn.Engine.SynHelper.Decrypt(msnElement.GetElementsByTagName("password").Item(0).InnerText, "")
 
             displayName = msnElement.GetElementsByTagName("name").Item(0).InnerText
             personalMessage = msnElement.GetElementsByTagName("message").Item(0).InnerText
 
-            Messenger.Credentials = New MSNPSharp.Credentials(jargonID, jargonpassword)
+            Messenger.Credentials = New MSNPSharp.Credentials(username, password)
 
             ' Handlers are attached here rather than in Login, so they are in place before any
             ' Connect.
