@@ -147,16 +147,16 @@ Public Class ContactsManager
 
         Public Overrides Sub Parse(ByVal caller As SynCaller)
             Try
-                For Each Apointment As ContactItem In GetContacts()
+                For Each contact As ContactItem In GetContacts()
                     Dim Count As Integer = 0
                     ' Adds one ContactTerm for every occurrence of every contact's lowercased name,
                     ' taken literally, as a whole word. A contact without a name is skipped.
-                    If Apointment.Name = "" Then Continue For
-                    Dim match As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(Apointment.Name.ToLower) & ")(?!\w)")
+                    If contact.Name = "" Then Continue For
+                    Dim match As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(contact.Name.ToLower) & ")(?!\w)")
 
                     For Count = 0 To match.Count - 1
                         Dim newNumberTerm As New ContactTerm
-                        newNumberTerm.ContactName = Apointment.Name
+                        newNumberTerm.ContactName = contact.Name
                         caller.Context.AddData(newNumberTerm, match.Item(Count))
 
                     Next
@@ -224,10 +224,10 @@ Public Class ContactsManager
                     Dim Response As New SynResponse
                     Response.ToSpeak = SynText.Generate("ContactsManager", "giveNames:found")
                     Dim msg As String = ""
-                    For Each Apptnmnt As ContactItem In GetContacts()
+                    For Each contact As ContactItem In GetContacts()
                         ' One name per line in the shown message; only the fixed "found" text is
                         ' spoken.
-                        msg &= String.Concat(Apptnmnt.Name, vbCrLf)
+                        msg &= String.Concat(contact.Name, vbCrLf)
                     Next
                     Response.Message = msg
                     cmd.Data.Caller.Respond(Response)
