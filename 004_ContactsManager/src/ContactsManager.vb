@@ -155,9 +155,9 @@ Public Class ContactsManager
                     Dim match As List(Of SynMatch) = SynHelper.GetMatches(caller.Message, "(?<!\w)(" & Regex.Escape(contact.Name.ToLower) & ")(?!\w)")
 
                     For Count = 0 To match.Count - 1
-                        Dim newNumberTerm As New ContactTerm
-                        newNumberTerm.ContactName = contact.Name
-                        caller.Context.AddData(newNumberTerm, match.Item(Count))
+                        Dim newContactTerm As New ContactTerm
+                        newContactTerm.ContactName = contact.Name
+                        caller.Context.AddData(newContactTerm, match.Item(Count))
 
                     Next
 
