@@ -246,14 +246,14 @@ Public Class ContactsManager
         Public Sub AddNumber(ByVal cmd As AddNumberTerm)
             Try
                 'Get the Name.
-                Dim ToPattern As String = "\b(of )\b"
+                Dim OfPattern As String = "\b(of )\b"
                 Dim IsPattern As String = "\b( is )\b"
                 Dim isPattern2 As String = "\b(is )\b"
 
                 ' For "the number of ann is 555 1234", the name is the text between "of " and " is
                 ' ", and the number is the text after "is ". The \b before "is" stops "this " from
                 ' matching.
-                Dim Name As String = SynText.TextBetweenPatterns(cmd.Data.Caller.Message, ToPattern, IsPattern)
+                Dim Name As String = SynText.TextBetweenPatterns(cmd.Data.Caller.Message, OfPattern, IsPattern)
                 Dim Number As String = SynText.TextAfterPattern(cmd.Data.Caller.Message, isPattern2)
 
                 ' The new contact goes through the settings page, so myPage must already exist
