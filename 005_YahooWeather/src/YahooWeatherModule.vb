@@ -16,12 +16,12 @@ Public Module YahooWeatherModule
     Dim tempUrl As String = "http://xml.weather.yahoo.com/forecastrss?w="
 
     ''' <summary>
-    ''' n is appended to the feed address. For example, n = 12345 gives "...forecastrss?w=12345".
+    ''' woeid is appended to the feed address. For example, woeid = 12345 gives "...forecastrss?w=12345".
     ''' </summary>
-    Function GetYahooWeather(ByVal n As Integer) As YahooResponse
+    Function GetYahooWeather(ByVal woeid As Integer) As YahooResponse
         Dim resp As New YahooResponse
 
-        url = tempUrl & n
+        url = tempUrl & woeid
         Dim doc As New XmlDocument()
         Dim readerSettings As New XmlReaderSettings()
         ' The reader settings default to Prohibit, which throws when the feed contains a DOCTYPE.
