@@ -26,10 +26,10 @@ Public Class YahooWeatherPage
                 Dim myInterval As XmlElement = myOwner.SettingsFile.GetElementsByTagName("interval").Item(0)
                 ' The attributes hold the slider value times 60 and are converted from string
                 ' implicitly. A non-numeric value throws into the handler below.
-                Dim minutes As Integer = myInterval.GetAttribute("minimum")
+                Dim minimum As Integer = myInterval.GetAttribute("minimum")
                 Dim maximum As Integer = myInterval.GetAttribute("maximum")
                 ' Dividing by 60 gives the slider position, e.g. a stored 300 shows as 5.
-                minimumBox.Value = minutes / 60
+                minimumBox.Value = minimum / 60
                 minimumLabel.Text = minimumBox.Value.ToString
                 maximumBox.Value = maximum / 60
                 maximumLabel.Text = maximumBox.Value.ToString
