@@ -109,13 +109,11 @@ Public Module YahooWeatherModule
                 Dim today As String = SetDay(nd.Attributes("day").InnerText)
                 ' With day "Mon", text "Sunny", high 80 and low 60, this gives "Monday - Sunny.
                 ' High: 80 Fahrenheit. Low: 60 Fahrenheit".
-                Dim _today As String = today + " - " + nd.Attributes("text").InnerText + ". High: " + nd.Attributes("high").InnerText + " Fahrenheit. Low: " + nd.Attributes("low").InnerText + " Fahrenheit"
-                resp.ForecastToday = _today
+                resp.ForecastToday = today + " - " + nd.Attributes("text").InnerText + ". High: " + nd.Attributes("high").InnerText + " Fahrenheit. Low: " + nd.Attributes("low").InnerText + " Fahrenheit"
             Else
                 Dim tomorrow As String = SetDay(nd.Attributes("day").InnerText)
 
-                Dim _tomorrow As String = tomorrow + " - " + nd.Attributes("text").InnerText + ". High: " + nd.Attributes("high").InnerText + " Fahrenheit. Low: " + nd.Attributes("low").InnerText + " Fahrenheit"
-                resp.ForecastTomorrow = _tomorrow
+                resp.ForecastTomorrow = tomorrow + " - " + nd.Attributes("text").InnerText + ". High: " + nd.Attributes("high").InnerText + " Fahrenheit. Low: " + nd.Attributes("low").InnerText + " Fahrenheit"
             End If
             count += 1
         Next
@@ -126,13 +124,10 @@ Public Module YahooWeatherModule
     Private Sub formatToday(ByVal Description As String, ByRef resp As YahooResponse)
         j = Description.IndexOf("<b>")
 
-        Dim _tmp2 As String = Description.Substring(j)
-
-        k = _tmp2.IndexOf("<BR />")
+        k = Description.Substring(j).IndexOf("<BR />")
 
         ' k is measured from j, so this slice ends just before "<BR />". The match is
         ' case-sensitive.
-        Dim text As String = Description.Substring(j, k)
         Dim nti As String = Description.Substring(j, k)
         nti = nti.Replace("</b>", "")
         nti = nti.Replace("<br />", "")
@@ -149,10 +144,9 @@ Public Module YahooWeatherModule
 
         i = Description.IndexOf("h"c)
 
-        Dim _tmp As String = Description.Substring(i)
         ' The image address starts at the first 'h' and is a fixed 37 characters long.
         ' PictureBox.Load fetches it synchronously.
-        Dim _img As String = _tmp.Substring(0, 37)
+        Dim _img As String = Description.Substring(i).Substring(0, 37)
 
         Dim imgBox As New PictureBox
         imgBox.Load(_img)
