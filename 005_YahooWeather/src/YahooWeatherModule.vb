@@ -128,18 +128,18 @@ Public Module YahooWeatherModule
 
         ' k is measured from j, so this slice ends just before "<BR />". The match is
         ' case-sensitive.
-        Dim nti As String = Description.Substring(j, k)
-        nti = nti.Replace("</b>", "")
-        nti = nti.Replace("<br />", "")
-        nti = nti.Replace("<br/>", "")
-        nti = nti.Replace("<b>", "")
+        Dim condition As String = Description.Substring(j, k)
+        condition = condition.Replace("</b>", "")
+        condition = condition.Replace("<br />", "")
+        condition = condition.Replace("<br/>", "")
+        condition = condition.Replace("<b>", "")
 
         ' The first 19 characters become the title. Shorter text throws
         ' ArgumentOutOfRangeException.
-        Dim title As String = nti.Substring(0, 19)
-        nti = nti.Substring(19, nti.Length - 19)
+        Dim title As String = condition.Substring(0, 19)
+        condition = condition.Substring(19, condition.Length - 19)
 
-        resp.Condition = nti
+        resp.Condition = condition
         resp.ConditionTitle = title
 
         i = Description.IndexOf("h"c)
