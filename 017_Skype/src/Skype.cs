@@ -49,17 +49,17 @@ namespace Skype
                 }
             
                 // Step 3: Create an icon to be displayed.
-                SynIcon page = new SynIcon();
+                SynIcon icon = new SynIcon();
                 // Here we just pass a reference to this class, then Syn will find the methods this plugin already has
                 // to register icons, prompts, and actions.
-                page.Plugin = this;
+                icon.Plugin = this;
                 // Here we pass in our instance of the settingsPage that allows the user to change the settings of the plugin.
-                page.Page = new SkypePage(this);
-                page.Title = SynText.Generate(this, "icon:title");
-                page.Description = SynText.Generate(this, "icon:description");
-                page.DisplayImage = Resources.SkypeImage;
+                icon.Page = new SkypePage(this);
+                icon.Title = SynText.Generate(this, "icon:title");
+                icon.Description = SynText.Generate(this, "icon:description");
+                icon.DisplayImage = Resources.SkypeImage;
                 // This method call will register our icon with SynEngine/SynStage.
-                Engine.SettingsPanel.AddIcon(page);
+                Engine.SettingsPanel.AddIcon(icon);
             
                 // Step 4: Check for completition
                 SynResponse toast = new SynResponse();
