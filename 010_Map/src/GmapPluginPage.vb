@@ -17,9 +17,9 @@ Public Class GmapPluginPage
             If myOwner.SettingsLoaded Then
                 ' The stored text must match an item exactly, such as "OpenStreetMap" or "15".
                 ' Otherwise IndexOf gives -1, which leaves the box with no selection.
-                mapComboBox.SelectedIndex = mapComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("provider").Item(0).InnerText.ToString)
-                DefaultZoomComboBox.SelectedIndex = DefaultZoomComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("defaultzoom").Item(0).InnerText.ToString)
-                ZoomLevelComboBox.SelectedIndex = ZoomLevelComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("zoomlevel").Item(0).InnerText.ToString)
+                mapComboBox.SelectedIndex = mapComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("provider").Item(0).InnerText)
+                DefaultZoomComboBox.SelectedIndex = DefaultZoomComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("defaultzoom").Item(0).InnerText)
+                ZoomLevelComboBox.SelectedIndex = ZoomLevelComboBox.Items.IndexOf(myOwner.SettingsFile.GetElementsByTagName("zoomlevel").Item(0).InnerText)
             End If
 
             mapProviderLabel.Text = SynText.Generate(myOwner, "page:mapProviderLabel")
