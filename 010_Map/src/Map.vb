@@ -89,9 +89,7 @@ Public Class Map : Inherits SynPlugin
                 cmd.Data.Caller.Respond(response)
 
 
-                Dim currentMap As Map = SynPlugin.GetPlugin("Map")
-
-                Dim mp As New MapPanel(searchStr, currentMap, cmd.Data.Caller)
+                Dim mp As New MapPanel(searchStr, SynPlugin.GetPlugin("Map"), cmd.Data.Caller)
                 ' The command is stored only after the panel is built, so a failed construction
                 ' leaves nothing in memory.
                 cmd.Data.Caller.Context.Memory.AddData(cmd)
