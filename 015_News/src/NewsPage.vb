@@ -33,17 +33,17 @@ Public Class NewsPage
             newlinks.Add("http://feeds.bbci.co.uk/news/entertainment_and_arts/rss.xml", "Entertainment & Arts")
             ' Item(0) is Nothing when the settings file has no newslink element, and the catch
             ' then skips the rest of the constructor.
-            Dim tempStr As String = myOwner.SettingsFile.GetElementsByTagName("newslink").Item(0).InnerText
-            Dim tempLink = ""
-            For Each tempLink In newlinks.Values
-                newsComboBox.Items.Add(tempLink)
+            Dim storedLink As String = myOwner.SettingsFile.GetElementsByTagName("newslink").Item(0).InnerText
+            Dim feedName = ""
+            For Each feedName In newlinks.Values
+                newsComboBox.Items.Add(feedName)
             Next
 
             ' A saved link that is not one of the listed feeds selects no feed; the rest is still
             ' loaded.
-            If newlinks.ContainsKey(tempStr) Then newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newlinks(tempStr))
+            If newlinks.ContainsKey(storedLink) Then newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newlinks(storedLink))
             ' Label4 shows the raw feed URL and not the display name.
-            Label4.Text = tempStr
+            Label4.Text = storedLink
 
             ' The stored text must match one of the four item strings exactly, otherwise IndexOf
             ' gives -1 and nothing is selected.
