@@ -8,40 +8,40 @@ Public Class NewsPage
     ''' Keys are feed URLs and values are the names shown in the combo box. Add throws on a
     ''' duplicate URL, and the reverse lookup by name needs names to be unique.
     ''' </summary>
-    Private newlinks As New Dictionary(Of String, String)
+    Private newsLinks As New Dictionary(Of String, String)
     Public Sub New(ByVal owner As News)
         Try
             myOwner = owner
             ' This call is required by the designer.
             InitializeComponent()
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/africa/rss.xml", "Africa")
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/asia/rss.xml", "Asia")
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/europe/rss.xml", "Europe")
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/latin_america/rss.xml", "Latin America")
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/middle_east/rss.xml", "Middle East")
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/us_and_canada/rss.xml", "US & Canada")
-            newlinks.Add("http://feeds.bbci.co.uk/news/england/rss.xml", "England")
-            newlinks.Add("http://feeds.bbci.co.uk/news/northern_ireland/rss.xml", "Northern Ireland")
-            newlinks.Add("http://feeds.bbci.co.uk/news/scotland/rss.xml", "Scotland")
-            newlinks.Add("http://feeds.bbci.co.uk/news/world/rss.xml", "World")
-            newlinks.Add("http://feeds.bbci.co.uk/news/business/rss.xml", "Business")
-            newlinks.Add("http://feeds.bbci.co.uk/news/politics/rss.xml", "Politics")
-            newlinks.Add("http://feeds.bbci.co.uk/news/health/rss.xml", "Health")
-            newlinks.Add("http://feeds.bbci.co.uk/news/education/rss.xml", "Education & Family")
-            newlinks.Add("http://feeds.bbci.co.uk/news/science_and_environment/rss.xml", "Science & Environment")
-            newlinks.Add("http://feeds.bbci.co.uk/news/technology/rss.xml", "Technology")
-            newlinks.Add("http://feeds.bbci.co.uk/news/entertainment_and_arts/rss.xml", "Entertainment & Arts")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/africa/rss.xml", "Africa")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/asia/rss.xml", "Asia")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/europe/rss.xml", "Europe")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/latin_america/rss.xml", "Latin America")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/middle_east/rss.xml", "Middle East")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/us_and_canada/rss.xml", "US & Canada")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/england/rss.xml", "England")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/northern_ireland/rss.xml", "Northern Ireland")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/scotland/rss.xml", "Scotland")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/world/rss.xml", "World")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/business/rss.xml", "Business")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/politics/rss.xml", "Politics")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/health/rss.xml", "Health")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/education/rss.xml", "Education & Family")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/science_and_environment/rss.xml", "Science & Environment")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/technology/rss.xml", "Technology")
+            newsLinks.Add("http://feeds.bbci.co.uk/news/entertainment_and_arts/rss.xml", "Entertainment & Arts")
             ' Item(0) is Nothing when the settings file has no newslink element, and the catch
             ' then skips the rest of the constructor.
             Dim storedLink As String = myOwner.SettingsFile.GetElementsByTagName("newslink").Item(0).InnerText
             Dim feedName = ""
-            For Each feedName In newlinks.Values
+            For Each feedName In newsLinks.Values
                 newsComboBox.Items.Add(feedName)
             Next
 
             ' A saved link that is not one of the listed feeds selects no feed; the rest is still
             ' loaded.
-            If newlinks.ContainsKey(storedLink) Then newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newlinks(storedLink))
+            If newsLinks.ContainsKey(storedLink) Then newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newsLinks(storedLink))
             ' Label4 shows the raw feed URL and not the display name.
             Label4.Text = storedLink
 
@@ -141,10 +141,10 @@ Public Class NewsPage
             If (myOwner.IsReady) Then
                 Dim newlink As String = ""
                 Dim i As Integer = 0
-                For i = 0 To newlinks.Keys.Count - 1
+                For i = 0 To newsLinks.Keys.Count - 1
                     ' Finds the URL for the chosen name, stopping at the first match.
-                    If (newlinks.Values(i) = newsComboBox.Text) Then
-                        newlink = newlinks.Keys(i)
+                    If (newsLinks.Values(i) = newsComboBox.Text) Then
+                        newlink = newsLinks.Keys(i)
                         Exit For
                     End If
                 Next
