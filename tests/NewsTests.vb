@@ -9,7 +9,7 @@ Public Class NewsTests
         Dim feeds As ComboBox = Find(page, "newsComboBox")
         Assert.Equal(17, feeds.Items.Count)
         Assert.Equal("World", feeds.Text)
-        Assert.Equal("http://feeds.bbci.co.uk/news/world/rss.xml", Find(page, "Label4").Text)
+        Assert.Equal("http://feeds.bbci.co.uk/news/world/rss.xml", Find(page, "newsUrlLabel").Text)
         Assert.Equal("News", Find(page, "SpeakComboBox").Text)
         Assert.Equal(10, Find(page, "minimumNewsBox").Value)
         Assert.Equal("60", Find(page, "maximumDisasterLabel").Text)
@@ -20,7 +20,7 @@ Public Class NewsTests
         link.InnerText = "http://example.org/news.rss"
         Try
             Dim other As Control = NewPage("News")
-            Assert.Equal("http://example.org/news.rss", Find(other, "Label4").Text)
+            Assert.Equal("http://example.org/news.rss", Find(other, "newsUrlLabel").Text)
             Assert.Equal("News", Find(other, "SpeakComboBox").Text)
         Finally
             link.InnerText = stored
@@ -33,7 +33,7 @@ Public Class NewsTests
         Dim feeds As ComboBox = Find(page, "newsComboBox")
         feeds.SelectedIndex = feeds.Items.IndexOf("Science & Environment")
         Assert.Equal("http://feeds.bbci.co.uk/news/science_and_environment/rss.xml", SavedElement("News", "newslink").InnerText)
-        Assert.Equal("http://feeds.bbci.co.uk/news/science_and_environment/rss.xml", Find(page, "Label4").Text)
+        Assert.Equal("http://feeds.bbci.co.uk/news/science_and_environment/rss.xml", Find(page, "newsUrlLabel").Text)
         Assert.Equal("Science & Environment", CType(Find(NewPage("News"), "newsComboBox"), ComboBox).Text)
     End Sub
 

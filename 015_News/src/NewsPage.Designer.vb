@@ -26,7 +26,7 @@ Partial Class NewsPage
         Me.newsComboBox = New Syn.Theme.Controls.MetroComboBox()
         Me.disasterTextBox = New Syn.Theme.Controls.MetroTextBox()
         Me.minimumNewsBox = New Syn.Theme.Controls.MetroTrackBar()
-        Me.Label4 = New Syn.Theme.Controls.MetroLabel()
+        Me.newsUrlLabel = New Syn.Theme.Controls.MetroLabel()
         Me.disasterRssLabel = New Syn.Theme.Controls.MetroLabel()
         Me.SpeakComboBox = New Syn.Theme.Controls.MetroComboBox()
         Me.speakLabel = New Syn.Theme.Controls.MetroLabel()
@@ -85,14 +85,14 @@ Partial Class NewsPage
         Me.minimumNewsBox.TabIndex = 3
         Me.minimumNewsBox.Text = "MetroTrackBar1"
         '
-        'Label4
+        'newsUrlLabel
         '
-        Me.Label4.AutoSize = True
-        Me.Label4.Location = New System.Drawing.Point(204, 63)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(32, 19)
-        Me.Label4.TabIndex = 4
-        Me.Label4.Text = "URL"
+        Me.newsUrlLabel.AutoSize = True
+        Me.newsUrlLabel.Location = New System.Drawing.Point(204, 63)
+        Me.newsUrlLabel.Name = "newsUrlLabel"
+        Me.newsUrlLabel.Size = New System.Drawing.Size(32, 19)
+        Me.newsUrlLabel.TabIndex = 4
+        Me.newsUrlLabel.Text = "URL"
         '
         'disasterRssLabel
         '
@@ -226,7 +226,7 @@ Partial Class NewsPage
         Me.Controls.Add(Me.SpeakComboBox)
         Me.Controls.Add(Me.speakLabel)
         Me.Controls.Add(Me.disasterRssLabel)
-        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.newsUrlLabel)
         Me.Controls.Add(Me.minimumNewsBox)
         Me.Controls.Add(Me.disasterTextBox)
         Me.Controls.Add(Me.newsComboBox)
@@ -241,7 +241,7 @@ Partial Class NewsPage
     Friend WithEvents newsComboBox As Syn.Theme.Controls.MetroComboBox
     Friend WithEvents disasterTextBox As Syn.Theme.Controls.MetroTextBox
     Friend WithEvents minimumNewsBox As Syn.Theme.Controls.MetroTrackBar
-    Friend WithEvents Label4 As Syn.Theme.Controls.MetroLabel
+    Friend WithEvents newsUrlLabel As Syn.Theme.Controls.MetroLabel
     Friend WithEvents disasterRssLabel As Syn.Theme.Controls.MetroLabel
     Friend WithEvents SpeakComboBox As Syn.Theme.Controls.MetroComboBox
     Friend WithEvents speakLabel As Syn.Theme.Controls.MetroLabel

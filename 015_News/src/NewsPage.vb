@@ -42,8 +42,8 @@ Public Class NewsPage
             ' A saved link that is not one of the listed feeds selects no feed; the rest is still
             ' loaded.
             If newsLinks.ContainsKey(storedLink) Then newsComboBox.SelectedIndex = newsComboBox.Items.IndexOf(newsLinks(storedLink))
-            ' Label4 shows the raw feed URL and not the display name.
-            Label4.Text = storedLink
+            ' newsUrlLabel shows the raw feed URL and not the display name.
+            newsUrlLabel.Text = storedLink
 
             ' The stored text must match one of the four item strings exactly, otherwise IndexOf
             ' gives -1 and nothing is selected.
@@ -152,7 +152,7 @@ Public Class NewsPage
                 ' An empty link means no name matched, and the file is left unchanged.
                 If (newlink <> "") Then
                     myOwner.SettingsFile.GetElementsByTagName("newslink").Item(0).InnerText = newlink
-                    Label4.Text = newlink
+                    newsUrlLabel.Text = newlink
                     myOwner.SaveSettings()
                 End If
             End If
