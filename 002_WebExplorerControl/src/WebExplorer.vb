@@ -271,12 +271,12 @@ Public Class WebExplorer
             Return CType(Me.Invoke(New Func(Of Boolean)(Function() IsTopMostWindow())), Boolean)
         Else
             Try
-                Dim b1 As Boolean = SynWin32Utility.WindowIsFocused(Me.Handle)
+                Dim isFocused As Boolean = SynWin32Utility.WindowIsFocused(Me.Handle)
                 ' The newest window counts as top-most even when it is not focused.
-                Dim b2 As Boolean = WebExplorerList.Item(WebExplorerList.Count - 1).Handle = Me.Handle
+                Dim isNewest As Boolean = WebExplorerList.Item(WebExplorerList.Count - 1).Handle = Me.Handle
 
 
-                Return b1 Or b2
+                Return isFocused Or isNewest
             Catch ex As Exception
                 SynLogger.Log(Me, "IsTopMostWindow", ex)
             End Try
