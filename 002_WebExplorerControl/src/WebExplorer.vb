@@ -181,8 +181,7 @@ Public Class WebExplorer
                 ' The index is 1-based, and element index-1 is read. Out of range or on error,
                 ' the result is "".
                 If ParagraphCount() >= index Then
-                    Dim text As String = Browser.Document.Body.GetElementsByTagName("p")(index - 1).InnerText
-                    Return text
+                    Return Browser.Document.Body.GetElementsByTagName("p")(index - 1).InnerText
                 End If
 
             Catch ex As Exception
