@@ -43,7 +43,6 @@ Public Class MediaSearch
                 ' converted implicitly to a number. If that element is missing, this line throws
                 ' and the catch logs it, so no viewer is shown.
                 Dim imageResult As IList(Of IImageResult) = simpleSearch.Search(parameter, SynPlugin.GetPlugin("MediaSearch").SettingsFile.GetElementsByTagName("limit").Item(0).InnerText)
-                Dim count As Integer = 0
                 Dim ImageExplorer As New ImageExplorer
                 For Each result As IImageResult In imageResult
                     Dim item As New ImageExplorerItem
