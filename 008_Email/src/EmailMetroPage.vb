@@ -119,7 +119,7 @@ Public Class EmailMetroPage
                 myOwner.SaveSettings()
             End If
         Catch ex As Exception
-            SynLogger.Log(Me, "minimumNewsBox_ValueChanged", ex)
+            SynLogger.Log(Me, "minimumEmailBox_Scroll", ex)
         End Try
     End Sub
 
@@ -134,7 +134,7 @@ Public Class EmailMetroPage
                 myOwner.SaveSettings()
             End If
         Catch ex As Exception
-            SynLogger.Log(Me, "maximumNewsBox_ValueChanged", ex)
+            SynLogger.Log(Me, "maximumEmailBox_Scroll", ex)
         End Try
     End Sub
 End Class
