@@ -882,7 +882,7 @@ Public Class Systems : Inherits SynPlugin
                 ' CreateObject late-binds the Shell.Application COM object. The method name is
                 ' resolved only when this line runs, and COM names are matched case-insensitively,
                 ' which is why UndoMinimizeALL also resolves.
-                Dim app = CreateObject("Shell.Application").WindowSwitcher()
+                CreateObject("Shell.Application").WindowSwitcher()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(WindowSwitcher)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(WindowSwitcher), ex)
@@ -890,7 +890,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub CascadeWindow(cmd As CascadeWindowTerm)
             Try
-                Dim app = CreateObject("Shell.Application").CascadeWindows()
+                CreateObject("Shell.Application").CascadeWindows()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(CascadeWindow)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(CascadeWindow), ex)
@@ -898,7 +898,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub TileHorizontally(cmd As TileHorizontallyTerm)
             Try
-                Dim app = CreateObject("Shell.Application").TileHorizontally()
+                CreateObject("Shell.Application").TileHorizontally()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(TileHorizontally)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(TileHorizontally), ex)
@@ -906,7 +906,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub TileVertically(cmd As TileVerticallyTerm)
             Try
-                Dim app = CreateObject("Shell.Application").TileVertically()
+                CreateObject("Shell.Application").TileVertically()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(TileVertically)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(TileVertically), ex)
@@ -914,7 +914,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub ToggleDesktop(cmd As ToggleDesktopTerm)
             Try
-                Dim app = CreateObject("Shell.Application").ToggleDesktop()
+                CreateObject("Shell.Application").ToggleDesktop()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(ToggleDesktop)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(ToggleDesktop), ex)
@@ -922,7 +922,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub MinimizeAllWindows(cmd As MinimizeAllTerm)
             Try
-                Dim app = CreateObject("Shell.Application").MinimizeAll()
+                CreateObject("Shell.Application").MinimizeAll()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(MinimizeAllWindows)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(MinimizeAllWindows), ex)
@@ -930,7 +930,7 @@ Public Class Systems : Inherits SynPlugin
         End Sub
         Public Sub UndoMinimizeAll(cmd As UndoMinimizeAllTerm)
             Try
-                Dim app = CreateObject("Shell.Application").UndoMinimizeALL()
+                CreateObject("Shell.Application").UndoMinimizeALL()
                 cmd.Data.Caller.Respond(SynText.Generate("Systems", NameOf(UndoMinimizeAll)))
             Catch ex As Exception
                 SynLogger.Log(Me, NameOf(UndoMinimizeAll), ex)
