@@ -843,7 +843,7 @@ Public Class Systems : Inherits SynPlugin
                 cmd.Data.Caller.Respond(_response)
                 SynFunctionUtility.StartProcess("devmgmt.msc")
             Catch ex As Exception
-                SynLogger.Log(Me, "OpenControlPanel", ex)
+                SynLogger.Log(Me, NameOf(OpenDeviceManager), ex)
             End Try
         End Sub
         Public Sub AvatarCalled(cmd As AvatarCalledTerm)
