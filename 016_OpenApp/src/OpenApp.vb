@@ -216,7 +216,7 @@ Public Class OpenApp
                 applist.Clear()
             End If
         Catch ex As Exception
-            SynLogger.LogOnce(Me, "SystemPowerStatus", ex)
+            SynLogger.LogOnce(Me, "ProgramNotRespondingService", ex)
         End Try
 
         Return Nothing
