@@ -68,7 +68,7 @@ Public Class ContactMetroPage
                 End If
             Next
         Catch ex As Exception
-            SynLogger.Log(Me, "SearchRemoveButton_Click", ex)
+            SynLogger.Log(Me, "removeButton_Click", ex)
         End Try
     End Sub
 

@@ -311,7 +311,7 @@ Public Class ContactsManager
                 Next
 
             Catch ex As Exception
-                SynLogger.Log(Me, "FindNumber", ex)
+                SynLogger.Log(Me, "FindAddress", ex)
 
             End Try
 
