@@ -480,7 +480,7 @@ Public Class Media
                     cmd.Data.Caller.Respond("Media", "resume_radio")
                 End If
             Catch ex As Exception
-                SynLogger.Log(Me, "PlayRadio", ex)
+                SynLogger.Log(Me, "ChangeRadio", ex)
             End Try
         End Sub
 
@@ -751,7 +751,7 @@ Public Class Media
                     term.Data.Caller.Respond("Media", "no_player")
                 End If
             Catch ex As Exception
-                SynLogger.Log(Me, "StopMusic", ex)
+                SynLogger.Log(Me, "StopVideo", ex)
             End Try
         End Sub
         Public Sub PauseVideo(term As PauseVideoTerm)
@@ -823,7 +823,7 @@ Public Class Media
                     cmd.Data.Caller.Respond("Media", "resume_music")
                 End If
             Catch ex As Exception
-                SynLogger.Log(Me, "PlayMusic", ex)
+                SynLogger.Log(Me, "PlaySong", ex)
             End Try
         End Sub
         Public Sub PlayMusic(cmd As PlayMusicTerm)

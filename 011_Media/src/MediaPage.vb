@@ -98,7 +98,7 @@ Public Class MediaPage
                 myOwner.SaveSettings()
             End If
         Catch ex As Exception
-            SynLogger.Log(Me, "displayFormCheckBox_CheckedChanged", ex)
+            SynLogger.Log(Me, "customRadioCheckBox_CheckedChanged", ex)
         End Try
     End Sub
 
@@ -116,7 +116,7 @@ Public Class MediaPage
             ' path already stored.
             myOwner.RefreshSongList()
         Catch ex As Exception
-            SynLogger.Log(Me, "selectFolderButton_Click", ex)
+            SynLogger.Log(Me, "selectSongFolderButton_Click", ex)
         End Try
     End Sub
 
@@ -133,7 +133,7 @@ Public Class MediaPage
             ' As with songs, this runs even when the dialog is cancelled.
             myOwner.RefreshVideoList()
         Catch ex As Exception
-            SynLogger.Log(Me, "selectFolderButton_Click", ex)
+            SynLogger.Log(Me, "selectVideoFolderButton_Click", ex)
         End Try
     End Sub
 
