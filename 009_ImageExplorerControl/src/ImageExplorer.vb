@@ -35,7 +35,6 @@ Public Class ImageExplorer
                 picBox.Size = picBox.Image.Size
                 picBox.BorderStyle = BorderStyle.FixedSingle
 
-                Dim bmp As New Bitmap(picBox.Image)
                 Using g As Graphics = Graphics.FromImage(picBox.Image), numberFont As New Font("Tahoma", 20)
                     ' The number is drawn onto the item's own thumbnail, 40 px in from the
                     ' bottom-right corner. For a 120x90 thumbnail it is drawn at (80, 50).
